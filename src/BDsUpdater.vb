@@ -1,11 +1,11 @@
-Imports MilaLia.Core.Extensions
+Imports InovarMais.Core.Extensions
 
 ' The BDs updater runs the update scripts (migrations) that are
 ' created in each module.
 Public Class BDsUpdater
     Private _Erro As String
     Private _pkEscola As Int32
-    Private _myBds As MilaLia.Core.Shared.BdItem()
+    Private _myBds As InovarMais.Core.Shared.BdItem()
 
     Public ReadOnly Property Erro As String
         Get
@@ -14,7 +14,7 @@ Public Class BDsUpdater
     End Property
 
 
-    Public Sub New(pkEscola As Int32, bds() As MilaLia.Core.Shared.BdItem)
+    Public Sub New(pkEscola As Int32, bds() As InovarMais.Core.Shared.BdItem)
         _myBds = bds
         _pkEscola = pkEscola
     End Sub
@@ -81,14 +81,14 @@ Public Class BDsUpdater
         Dim Datas As New List(Of Date)
         Dim ActualizacoesService As DAL.ActualizacoesService = Nothing
 
-        If _myBds.Contains(MilaLia.Core.Shared.BdItem.AZ) Then
+        If _myBds.Contains(InovarMais.Core.Shared.BdItem.AZ) Then
             ActualizacoesService = New DAL.ActualizacoesService()
             Datas.AddRange(ActualizacoesService.Datas)
 
             ' More than 12 dates in the old files is treated as new versions having been added
             ' there, and Run fails with that message.
             If Datas.Count > 12 Then
-                Aux_VersaoAdicionadaNumFicheiroAntigo(MilaLia.Core.Shared.BdItem.AZ)
+                Aux_VersaoAdicionadaNumFicheiroAntigo(InovarMais.Core.Shared.BdItem.AZ)
                 Return False
             End If
         End If
@@ -96,8 +96,8 @@ Public Class BDsUpdater
 
         ' Dates are deduplicated and applied oldest first. Errors from every date are collected
         ' instead of stopping at the first.
-        For Each Data In Datas.Distinct().OrderBy(Function(x) x)
-            If _myBds.Contains(MilaLia.Core.Shared.BdItem.AZ) Then
+        For Each Data As Date In Datas.Distinct().OrderBy(Function(x) x)
+            If _myBds.Contains(InovarMais.Core.Shared.BdItem.AZ) Then
                 Erro.AddRange(ActualizacoesService.FazActualizacoes(_pkEscola, Data))
             End If
         Next
@@ -112,7 +112,7 @@ Public Class BDsUpdater
         Return False
     End Function
 
-    Private Sub Aux_VersaoAdicionadaNumFicheiroAntigo(bd As MilaLia.Core.Shared.BdItem)
+    Private Sub Aux_VersaoAdicionadaNumFicheiroAntigo(bd As InovarMais.Core.Shared.BdItem)
         _Erro = "Foram criadas versões nos ficheiros antigos: '" & bd.GetDescription() & "'"
     End Sub
 End Class

@@ -1,7 +1,7 @@
-Imports MilaLia.Core
-Imports MilaLia.Core.Extensions
-Imports MilaLia.Core.Extensions.Data
-Imports bdIt = MilaLia.Core.Shared.BdItem
+Imports InovarMais.Core
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Extensions.Data
+Imports bdIt = InovarMais.Core.Shared.BdItem
 
 ' This class includes a couple of methods to manipulate the DB schema.
 ' It registers when a change was last made, for future similar updates.

@@ -6,7 +6,7 @@ Friend Class ClassificationCodePadding2015004
     Inherits CIBEHelper
     Implements IUpdateBD
 
-    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
             Return 8
         End Get
@@ -36,15 +36,15 @@ Friend Class ClassificationCodePadding2015004
         ' This must run before the rebuild below so the concatenated code gets two-digit segments,
         ' e.g. Tipo '2' becomes '02'. Only length-1 values match, so a rerun changes nothing.
         Dim sql = "UPDATE I_ClassificacaoInventario SET Tipo='0'+Tipo, ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO AUTOMÁTICA' WHERE LEN(Tipo)=1"
-        MilaLia.Core.SQL.X(8, sql)
+        InovarMais.Core.SQL.X(8, sql)
         sql = "UPDATE I_ClassificacaoInventario SET Bem='0'+Bem, ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO AUTOMÁTICA' WHERE LEN(Bem)=1"
-        MilaLia.Core.SQL.X(8, sql)
+        InovarMais.Core.SQL.X(8, sql)
         ' There is no WHERE clause, so every row is recomputed and any hand-set code is
         ' overwritten. Example: '104' + '02' + '07' gives '1040207', while an empty Bem gives a
         ' five-character code such as '11016'. Under SQL Server's default setting, a NULL part
         ' makes the whole result NULL.
         sql = "UPDATE I_ClassificacaoInventario SET Classificacao=Classe+Tipo+Bem, ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO AUTOMÁTICA'"
-        MilaLia.Core.SQL.X(8, sql)
+        InovarMais.Core.SQL.X(8, sql)
     End Sub
 
 End Class

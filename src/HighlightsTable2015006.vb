@@ -6,7 +6,7 @@ Friend Class HighlightsTable2015006
     Inherits CIBEHelper
     Implements IUpdateBD
 
-    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
             Return 8
         End Get

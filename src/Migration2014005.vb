@@ -9,9 +9,9 @@ Class Migration2014005
     ''' <summary>
     ''' Indica em que Bd correrá o Update
     ''' </summary>
-    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return MilaLia.Core.Shared.BdItem.CIBE
+            Return InovarMais.Core.Shared.BdItem.CIBE
         End Get
     End Property
     Public Overrides Function Version() As String

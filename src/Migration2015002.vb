@@ -1,5 +1,5 @@
-Imports MilaLia.Core.Extensions.Data.DataRows
-Imports MilaLia.Core.Extensions.Collections.Dictionaries
+Imports InovarMais.Core.Extensions.Data.DataRows
+Imports InovarMais.Core.Extensions.Collections.Dictionaries
 
 ''' <summary>
 ''' Schema update 2015.002. Every inventory item without a depreciation row gets an "Aquisição" row.
@@ -13,9 +13,9 @@ Class Migration2015002
     ''' <summary>
     ''' Indica em que Bd correrá o Update
     ''' </summary>
-    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return MilaLia.Core.Shared.BdItem.CIBE
+            Return InovarMais.Core.Shared.BdItem.CIBE
         End Get
     End Property
     Public Overrides Function Version() As String
@@ -48,7 +48,7 @@ Class Migration2015002
         Dim sql As String
         Dim dc As New Dictionary(Of Integer, Tuple(Of Integer, Integer, Double))
         sql = "SELECT VidaUtil,TaxaAmortizacao,Pk_ClassificacaoInventario FROM I_ClassificacaoInventario"
-        Dim dt As DataTable = MilaLia.Core.SQL.Q(MilaLia.Core.Shared.BdItem.CIBE, sql)
+        Dim dt As DataTable = InovarMais.Core.SQL.Q(InovarMais.Core.Shared.BdItem.CIBE, sql)
         Dim pkClassificacao As Integer
         For Each dr As DataRow In dt.Rows
             Dim vidaUtil As Integer
@@ -73,7 +73,7 @@ Class Migration2015002
         Dim sql As String
         Dim dc As New Dictionary(Of Integer, Integer)
         sql = "SELECT Pk_AmortizacaoInventario,Fk_Iventario FROM I_AmortizacaoInventario"
-        Dim dt As DataTable = MilaLia.Core.SQL.Q(MilaLia.Core.Shared.BdItem.CIBE, sql)
+        Dim dt As DataTable = InovarMais.Core.SQL.Q(InovarMais.Core.Shared.BdItem.CIBE, sql)
         Dim idInvAmortizacao As Integer
         Dim idInventario As Integer
         For Each dr As DataRow In dt.Rows
@@ -120,7 +120,7 @@ Class Migration2015002
         ' The left join with IS NULL keeps only items with no depreciation row. Each such item
         ' appears once.
         sql += " WHERE I_AmortizacaoInventario.Fk_Iventario IS NULL"
-        dt = MilaLia.Core.SQL.Q(MilaLia.Core.Shared.BdItem.CIBE, sql)
+        dt = InovarMais.Core.SQL.Q(InovarMais.Core.Shared.BdItem.CIBE, sql)
 
         Dim Data As New DateTime(1900, 1, 1)
         Dim PkAmortizacao As Integer

@@ -7,7 +7,7 @@ Friend Class YearAndTableSetup2015005
     Inherits CIBEHelper
     Implements IUpdateBD
 
-    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
             Return 8
         End Get
@@ -65,9 +65,9 @@ Friend Class YearAndTableSetup2015005
         ' statements would leave all years locked. This pass uses the unclamped clock year.
         ' VerificaAnos repeats the step with its own year, and its result is the one that stays.
         Dim sql As String = "UPDATE " & DAL.Tables.I_Ano & " SET " & DAL.I_Ano.Columns.Bloqueado & "=1"
-        MilaLia.Core.SQL.X(8, sql)
+        InovarMais.Core.SQL.X(8, sql)
         sql = "UPDATE " & DAL.Tables.I_Ano & " SET " & DAL.I_Ano.Columns.Bloqueado & "=0 WHERE " & DAL.I_Ano.Columns.Ano & "=" & DateTime.Now.Year
-        MilaLia.Core.SQL.X(8, sql)
+        InovarMais.Core.SQL.X(8, sql)
         CorrigeClassificacoes()
         VerificaAnos()
     End Sub
@@ -78,12 +78,12 @@ Friend Class YearAndTableSetup2015005
     ''' </summary>
     Sub VerificaAnos()
         Dim sql = "SELECT * FROM I_Ano"
-        Dim dtAnos = MilaLia.Core.SQL.Q(8, sql)
+        Dim dtAnos = InovarMais.Core.SQL.Q(8, sql)
         Dim dict As New Dictionary(Of Integer, Integer)
         For Each dr As DataRow In dtAnos.Rows
             ' A row whose Ano cannot be read counts as 0, which lies outside the loop range and so
             ' never suppresses an insert. Duplicate years collapse into one key.
-            Dim ano = MilaLia.Core.Extensions.Data.DataRows.Try(dr, "Ano", 0)
+            Dim ano = InovarMais.Core.Extensions.Data.DataRows.Try(dr, "Ano", 0)
             If Not dict.ContainsKey(ano) Then
                 dict.Add(ano, ano)
             End If
@@ -95,22 +95,22 @@ Friend Class YearAndTableSetup2015005
         For i As Integer = 2000 To anoAtual
             If Not dict.ContainsKey(i) Then
                 ' New years are inserted locked; the only unlock happens after the loop.
-                MilaLia.Core.SQL.X(8, "INSERT INTO I_Ano (Ano,Bloqueado,CreatedBy,CreatedOn,ModifiedOn,ModifiedBy)" &
+                InovarMais.Core.SQL.X(8, "INSERT INTO I_Ano (Ano,Bloqueado,CreatedBy,CreatedOn,ModifiedOn,ModifiedBy)" &
                                           " VALUES(" & i & ",1,'Atualização Automática',GETDATE(),GETDATE(),'Atualização Automática')")
 
             End If
 
         Next
-        MilaLia.Core.SQL.X(8, "UPDATE I_Ano SET Bloqueado=1")
-        MilaLia.Core.SQL.X(8, "UPDATE I_Ano SET Bloqueado=0 WHERE Ano=" & anoAtual)
+        InovarMais.Core.SQL.X(8, "UPDATE I_Ano SET Bloqueado=1")
+        InovarMais.Core.SQL.X(8, "UPDATE I_Ano SET Bloqueado=0 WHERE Ano=" & anoAtual)
 
         sql = "SELECT Pk_Ano FROM I_Ano WHERE Ano=" & anoAtual
-        dtAnos = MilaLia.Core.SQL.Q(8, sql)
+        dtAnos = InovarMais.Core.SQL.Q(8, sql)
         ' When no row for the year is found, the configuration is left unchanged. An unreadable
         ' Pk_Ano writes 0.
         If dtAnos.Rows.Count > 0 Then
-            Dim fkAno = MilaLia.Core.Extensions.Data.DataRows.Try(dtAnos.Rows(0), "Pk_Ano", 0)
-            MilaLia.Core.SQL.X(8, "UPDATE I_Configuracao SET Fk_Ano=" & fkAno & " WHERE Pk_Configuaracao=1")
+            Dim fkAno = InovarMais.Core.Extensions.Data.DataRows.Try(dtAnos.Rows(0), "Pk_Ano", 0)
+            InovarMais.Core.SQL.X(8, "UPDATE I_Configuracao SET Fk_Ano=" & fkAno & " WHERE Pk_Configuaracao=1")
         End If
     End Sub
 
@@ -122,12 +122,12 @@ Friend Class YearAndTableSetup2015005
     ''' </summary>
     Sub CorrigeClassificacoes()
         Dim sql = "UPDATE I_ClassificacaoInventario SET Bem='',Classificacao='10502' WHERE Pk_ClassificacaoInventario=380 AND classe='105' AND tipo='02'"
-        MilaLia.Core.SQL.X(8, sql)
+        InovarMais.Core.SQL.X(8, sql)
         sql = "UPDATE I_ClassificacaoInventario SET Tipo='03',Classificacao=Classe+'03'+Bem WHERE Pk_ClassificacaoInventario>=388 AND Pk_ClassificacaoInventario<=408 AND classe='105'"
-        MilaLia.Core.SQL.X(8, sql)
+        InovarMais.Core.SQL.X(8, sql)
         sql = "UPDATE I_ClassificacaoInventario SET Tipo='04',Classificacao=Classe+'04'+Bem WHERE Pk_ClassificacaoInventario>=409 AND Pk_ClassificacaoInventario<=424 AND classe='105'"
-        MilaLia.Core.SQL.X(8, sql)
+        InovarMais.Core.SQL.X(8, sql)
         sql = "UPDATE I_ClassificacaoInventario SET Tipo='05',Classificacao=Classe+'05'+Bem WHERE Pk_ClassificacaoInventario>=425 AND Pk_ClassificacaoInventario<=434 AND classe='105'"
-        MilaLia.Core.SQL.X(8, sql)
+        InovarMais.Core.SQL.X(8, sql)
     End Sub
 End Class

@@ -386,7 +386,7 @@ Namespace DAL
         End Sub
 
         Private Sub PreencheTabelaI_ClassificacaoInventario()
-            Dim dados As String = EmbeddedResourceLoader.LoadEmbeddedText("I_ClassificacaoInventario.txt")
+            Dim dados As String = EmbededResourceLoader.LoadEmbeddedText("I_ClassificacaoInventario.txt")
             ' Lines are split on CRLF with empty entries kept. Every line, the last included,
             ' needs at least five ";" fields. A shorter line throws before anything is executed;
             ' CriaTabela, the only caller, then logs it and the table stays empty.

@@ -1,7 +1,7 @@
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
-Imports MilaLia.Core
-Imports MilaLia.Core.Extensions.Data
+Imports InovarMais.Core
+Imports InovarMais.Core.Extensions.Data
 
 Namespace DAL
 Public Class ContabilidadeService

@@ -9,7 +9,7 @@ Imports SubSonic
 Imports SubSonic.Schema 
 Imports SubSonic.DataService 
 Imports SubSonic.Utilities 
-Imports MilaLia.Core
+Imports InovarMais.Core
 
 Namespace DAL
 ''' <summary>

@@ -27,7 +27,7 @@ Public Class I_ConfigEtiquetasCollection
                     End Select
                 End If
                 If remove Then
-                    Remove(item)
+                    Me.Remove(item)
                     ' The record is already gone, so its remaining conditions are skipped.
                     Exit For
                 End If

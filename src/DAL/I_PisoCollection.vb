@@ -1,7 +1,6 @@
 Imports SubSonic
 
 Namespace DAL
-<Serializable()> _
 Public Class I_PisoCollection
     Inherits ActiveList(Of I_Piso, I_PisoCollection)
     ''' <summary>

@@ -1,9 +1,9 @@
 Imports SubSonic
 Imports System.Collections.Generic
 Imports System.Text
-Imports MilaLia.Core
-Imports MilaLia.Core.Shared
-Imports MilaLia.Core.Extensions.Data
+Imports InovarMais.Core
+Imports InovarMais.Core.Shared
+Imports InovarMais.Core.Extensions.Data
 Imports InvDAL.Dto
 
 Namespace DAL

@@ -25,6 +25,7 @@ Namespace DAL
         ''' lookups by this constant will not match that class's schema.
         ''' </summary>
         Public Shared _NewModelPersistence As String = "_NewModelPersistence"
+        Public Shared D_ContasPOC As String = "D_ContasPOC"
         Public Shared D_Versao As String = "D_Versao"
         Public Shared I_Actividade As String = "I_Actividade"
         Public Shared I_Amortizacao As String = "I_Amortizacao"

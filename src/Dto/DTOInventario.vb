@@ -1,4 +1,4 @@
-Imports MilaLia.Core.Extensions.Data
+Imports InovarMais.Core.Extensions.Data
 Imports InvDAL.DAL
 
 Namespace Dto
