@@ -2573,7 +2573,7 @@ Public Class InventarioService
         Dim i As I_Inventario = New I_Inventario(PkInventario)
         If i.IsNew Then Return False
 
-        Return If(i.NumInventario <> NumInventario, True, True)
+        Return If(i.NumInventario <> NumInventario, True, False)
 
     End Function
     Public Function PodeAlterarUsarNumInventario(ByVal PkInventario As Integer, ByVal NumInventario As Integer, ByRef Erro As String) As Boolean
