@@ -18,12 +18,6 @@ Public Class ImpressoesServiceTests
         Return c.Pk_CodAquisicao
     End Function
 
-    Private Shared Function CodAbate(ByVal codigo As String, ByVal designacao As String) As Integer
-        Dim c As New I_CodAbate() With {.Codigo = codigo, .Designacao = designacao}
-        c.Save()
-        Return c.Pk_CodAbate
-    End Function
-
     ''' <summary>Alteration codes A1 to A5, keys 1 to 5: the maps read 2, 3 and 5 by key.</summary>
     Private Shared Sub CodigosAlteracao()
         For i = 1 To 5

@@ -22,13 +22,6 @@ Public Class InventarioServiceOperationsTests
         Return item
     End Function
 
-    Private Shared Function CodAbate(cod As String) As Integer
-        Dim c As New I_CodAbate()
-        c.Codigo = cod
-        c.Save()
-        Return c.Pk_CodAbate
-    End Function
-
     Private Shared Function CodAlteracao(cod As String) As Integer
         Dim c As New I_CodAlteracao()
         c.Codigo = cod

@@ -20,6 +20,13 @@ Public Module Inventory
         Return c
     End Function
 
+    '''<summary>A write-off code; returns its key.</summary>
+    Public Function CodAbate(ByVal codigo As String, Optional ByVal designacao As String = Nothing) As Integer
+        Dim c As New I_CodAbate() With {.Codigo = codigo, .Designacao = designacao}
+        c.Save()
+        Return c.Pk_CodAbate
+    End Function
+
     ''' <summary>
     ''' Saves an item with the given number, designation, date and acquisition value; the other
     ''' arguments of GravaInventario stay empty unless given.
