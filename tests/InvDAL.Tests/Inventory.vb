@@ -20,7 +20,7 @@ Public Module Inventory
         Return c
     End Function
 
-    '''<summary>A write-off code; returns its key.</summary>
+    ''' <summary>A write-off code; returns its key.</summary>
     Public Function CodAbate(ByVal codigo As String, Optional ByVal designacao As String = Nothing) As Integer
         Dim c As New I_CodAbate() With {.Codigo = codigo, .Designacao = designacao}
         c.Save()
