@@ -44,7 +44,7 @@ Module Program
             Dim item = inv.GravaInventario(0, inv.CarregaUltimoNumEventario() + 1, itens(i).Designacao, classe.Pk_ClassificacaoInventario,
                                            pkLocal, New Date(ano, 3, 10), "RO-" & (i + 1), 0, "", "", "", "", "", "", 0, 0, 0, "", pkFornecedor, 0,
                                            0, 0, 0, "", "FT-" & (i + 1), pkResponsavel, "", mensagem, "admin", "", "", itens(i).Valor, 0, "", compra.Pk_CodAquisicao, "", despesa.Pk_TipoDespesaAquisicao, Nothing)
-            inv.GravaInventarioAquisicao(0, item.Pk_Inventario, compra.Pk_CodAquisicao, despesa.Pk_TipoDespesaAquisicao, itens(i).Valor, 0, 0, Nothing, Nothing, 0, 0, False)
+            inv.GravaInventarioAquisicao(0, item.Pk_Inventario, compra.Pk_CodAquisicao, despesa.Pk_TipoDespesaAquisicao, itens(i).Valor, 0, 0, New Date(ano, 3, 10), New Date(ano, 3, 10), 0, 0, False)
         Next
 
         Console.WriteLine("Items:")

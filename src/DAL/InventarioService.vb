@@ -572,7 +572,7 @@ Public Class InventarioService
     Public Sub GravaAlteracaoDoInventario(ByVal Pk_InventarioAlteracao As Integer, ByVal Fk_Inventario As Integer, ByVal Fk_CodAlteracao As Integer, ByVal data As Date, ByVal ValorAlteracao As Double, ByVal VidaUtil As Integer, ByVal TaxaDeAmortisacao As Integer)
 
 
-        Dim a As New I_InventarioAlteracao()
+        Dim a As New I_InventarioAlteracao(Pk_InventarioAlteracao)
         a.Pk_InventarioAlteracao = Pk_InventarioAlteracao
         a.Fk_Inventario = Fk_Inventario
         a.Fk_CodAlteracao = Fk_CodAlteracao

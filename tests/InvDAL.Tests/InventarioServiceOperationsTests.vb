@@ -57,6 +57,9 @@ Public Class InventarioServiceOperationsTests
 
         svc.GravaAlteracaoDoInventario(0, item.Pk_Inventario, cod, New Date(2023, 6, 1), 50, 5, 0)
         Assert.Equal(2, svc.CarregaInventarioAlteracao().Count)
+        Dim nova = svc.CarregaInventarioAlteracao(item.Pk_Inventario).Single(Function(x) x.Pk_InventarioAlteracao <> alt.Pk_InventarioAlteracao)
+        svc.GravaAlteracaoDoInventario(nova.Pk_InventarioAlteracao, item.Pk_Inventario, cod, New Date(2023, 6, 1), 75, 5, 0)
+        Assert.Equal({300.0, 75.0}, svc.CarregaInventarioAlteracao(item.Pk_Inventario).Select(Function(x) x.ValorAlteracao).OrderByDescending(Function(v) v))
         Assert.True(svc.ExistemAlteracoes(item.Pk_Inventario))
 
         For Each a In svc.CarregaInventarioAlteracao(item.Pk_Inventario)
