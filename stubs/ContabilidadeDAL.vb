@@ -20,6 +20,23 @@ Namespace ContabilidadeDAL.DALContab
             col.IsReadOnly = False
             tbl.Columns.Add(col)
         End Sub
+
+        ''' <summary>The columns that the chart of accounts and its legacy table share.</summary>
+        Friend Sub AddAccountColumns(tbl As TableSchema.Table)
+            AddColumn(tbl, "PK_ContaPOC", DbType.Int32, 0, True)
+            AddColumn(tbl, "FK_Escola", DbType.Int32, 0)
+            AddColumn(tbl, "Deleted", DbType.Boolean, 0)
+            AddColumn(tbl, "CodigoConta", DbType.String, 50)
+            AddColumn(tbl, "Descricao", DbType.String, 255)
+            AddColumn(tbl, "Ativa", DbType.Boolean, 0)
+            AddColumn(tbl, "Classificacao", DbType.String, 50)
+            AddColumn(tbl, "ClassificacaoAA", DbType.String, 50)
+            AddColumn(tbl, "VidaUtilInventario", DbType.Double, 0)
+            AddColumn(tbl, "TipoContaReceitaDespesa", DbType.String, 50)
+            AddColumn(tbl, "BLC_DR1", DbType.String, 50)
+            AddColumn(tbl, "BLC_DR2", DbType.String, 50)
+            AddColumn(tbl, "SinalNegativo", DbType.Boolean, 0)
+        End Sub
     End Module
 
     ''' <summary>The accounting chart of accounts (one row per school, year and account).</summary>
@@ -38,19 +55,7 @@ Namespace ContabilidadeDAL.DALContab
                 Dim tbl As New TableSchema.Table("D_ContasPOC", TableType.Table, DataService.GetInstance("BD_Inovar_Apoio"))
                 tbl.Columns = New TableSchema.TableColumnCollection()
                 tbl.SchemaName = "dbo"
-                AddColumn(tbl, "PK_ContaPOC", DbType.Int32, 0, True)
-                AddColumn(tbl, "FK_Escola", DbType.Int32, 0)
-                AddColumn(tbl, "Deleted", DbType.Boolean, 0)
-                AddColumn(tbl, "CodigoConta", DbType.String, 50)
-                AddColumn(tbl, "Descricao", DbType.String, 255)
-                AddColumn(tbl, "Ativa", DbType.Boolean, 0)
-                AddColumn(tbl, "Classificacao", DbType.String, 50)
-                AddColumn(tbl, "ClassificacaoAA", DbType.String, 50)
-                AddColumn(tbl, "VidaUtilInventario", DbType.Double, 0)
-                AddColumn(tbl, "TipoContaReceitaDespesa", DbType.String, 50)
-                AddColumn(tbl, "BLC_DR1", DbType.String, 50)
-                AddColumn(tbl, "BLC_DR2", DbType.String, 50)
-                AddColumn(tbl, "SinalNegativo", DbType.Boolean, 0)
+                AddAccountColumns(tbl)
                 AddColumn(tbl, "AnoCivil", DbType.Int32, 0)
                 BaseSchema = tbl
                 DataService.Providers("BD_Inovar_Apoio").AddSchema("D_ContasPOC", tbl)
@@ -75,6 +80,37 @@ Namespace ContabilidadeDAL.DALContab
         Public Shared ReadOnly Property AnoCivilColumn() As TableSchema.TableColumn
             Get
                 Return Schema.Columns(13)
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>The chart of accounts of the years up to 2016, with D_ContasPOC's column names and
+    ''' no year.</summary>
+    <Serializable()>
+    Public Class D_ContasPOC_Antiga_V4
+        Inherits ActiveRecord(Of D_ContasPOC_Antiga_V4)
+
+        Public Sub New()
+            SetSQLProps()
+            SetDefaults()
+            MarkNew()
+        End Sub
+
+        Protected Shared Sub SetSQLProps()
+            If Not IsSchemaInitialized Then
+                Dim tbl As New TableSchema.Table("D_ContasPOC_Antiga_V4", TableType.Table, DataService.GetInstance("BD_Inovar_Apoio"))
+                tbl.Columns = New TableSchema.TableColumnCollection()
+                tbl.SchemaName = "dbo"
+                AddAccountColumns(tbl)
+                BaseSchema = tbl
+                DataService.Providers("BD_Inovar_Apoio").AddSchema("D_ContasPOC_Antiga_V4", tbl)
+            End If
+        End Sub
+
+        Public Shared ReadOnly Property Schema() As TableSchema.Table
+            Get
+                If BaseSchema Is Nothing Then SetSQLProps()
+                Return BaseSchema
             End Get
         End Property
     End Class

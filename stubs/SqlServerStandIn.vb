@@ -12,6 +12,9 @@ Namespace SqlServerStandIn
         ' The form in which the stand-in stores dates.
         Friend Const DateFormat As String = "yyyy-MM-dd HH:mm:ss"
 
+        ' The collation that the project's table definitions name, given to every text column.
+        Friend Const TextCollation As String = "SQL_Latin1_General_CP1_CI_AS"
+
         Private Shared ReadOnly Initialised As New HashSet(Of String)()
 
         Private Shared ReadOnly LiteralPattern As New Regex("'((?:[^']|'')*)'")
@@ -39,6 +42,7 @@ Namespace SqlServerStandIn
             SqliteFunction.RegisterFunction(GetType(MonthFunction))
             SqliteFunction.RegisterFunction(GetType(LenFunction))
             SqliteFunction.RegisterFunction(GetType(ObjectIdFunction))
+            SqliteFunction.RegisterFunction(GetType(TextCollationFunction))
         End Sub
 
         ''' <summary>
@@ -306,6 +310,16 @@ Namespace SqlServerStandIn
             Inherits SqliteFunction
             Public Overrides Function Invoke(args As Object()) As Object
                 Return DBNull.Value
+            End Function
+        End Class
+
+        ' As SQL Server's SQL_Latin1_General_CP1_CI_AS: case and trailing spaces are ignored, and
+        ' accented letters sort beside their base letter.
+        <SqliteFunction(Name:=TextCollation, FuncType:=FunctionType.Collation)>
+        Friend Class TextCollationFunction
+            Inherits SqliteFunction
+            Public Overrides Function Compare(param1 As String, param2 As String) As Integer
+                Return String.Compare(param1.TrimEnd(" "c), param2.TrimEnd(" "c), CultureInfo.InvariantCulture, CompareOptions.IgnoreCase)
             End Function
         End Class
 

@@ -126,17 +126,15 @@ Namespace SubSonic
 
         ''' <summary>Inserts a new record (reading back its identity) or updates the changed columns
         ''' of an existing one by its primary key.</summary>
-        Friend Sub Persist(userName As String, audit As Boolean)
+        Friend Sub Persist(userName As String)
             Dim tbl = Table()
             Dim stamp As DateTime = DateTime.Now
-            If audit Then
-                If _isNew Then
-                    SetAudit(tbl, "CreatedOn", stamp)
-                    SetAudit(tbl, "CreatedBy", userName)
-                End If
-                SetAudit(tbl, "ModifiedOn", stamp)
-                SetAudit(tbl, "ModifiedBy", userName)
+            If _isNew Then
+                SetAudit(tbl, "CreatedOn", stamp)
+                SetAudit(tbl, "CreatedBy", userName)
             End If
+            SetAudit(tbl, "ModifiedOn", stamp)
+            SetAudit(tbl, "ModifiedBy", userName)
             Dim key = tbl.PrimaryKey
             If _isNew Then
                 Dim names As New List(Of String)
@@ -210,14 +208,15 @@ Namespace SubSonic
         Protected Sub New()
         End Sub
 
+        ''' <summary>As Save(""): the audit columns get the time and an empty user name.</summary>
         Public Sub Save()
-            Persist(Nothing, False)
+            Save("")
         End Sub
 
         ''' <summary>Saves and records the user and time in CreatedBy/CreatedOn (insert) and
         ''' ModifiedBy/ModifiedOn (insert and update), where the table has those columns.</summary>
         Public Sub Save(userName As String)
-            Persist(userName, True)
+            Persist(userName)
         End Sub
 
         Public Shared Function Delete(keyID As Object) As Integer

@@ -79,6 +79,8 @@ Namespace SubSonic
                 Return "CREATE TABLE IF NOT EXISTS [" & Name & "] (" & String.Join(", ", parts) & ")"
             End Function
 
+            Private Const TextCollation As String = " COLLATE " & SqlServerStandIn.StandInDatabase.TextCollation
+
             Private Shared Function SqliteType(c As TableColumn) As String
                 Select Case c.DataType
                     Case DbType.Int32 : Return "INT"
@@ -94,9 +96,9 @@ Namespace SubSonic
                     Case DbType.Guid : Return "UNIQUEIDENTIFIER"
                     Case DbType.Binary : Return "BLOB"
                     Case DbType.AnsiString, DbType.AnsiStringFixedLength
-                        Return If(c.MaxLength > 0, "VARCHAR(" & c.MaxLength & ")", "TEXT")
+                        Return If(c.MaxLength > 0, "VARCHAR(" & c.MaxLength & ")", "TEXT") & TextCollation
                     Case Else
-                        Return If(c.MaxLength > 0, "NVARCHAR(" & c.MaxLength & ")", "NTEXT")
+                        Return If(c.MaxLength > 0, "NVARCHAR(" & c.MaxLength & ")", "NTEXT") & TextCollation
                 End Select
             End Function
         End Class

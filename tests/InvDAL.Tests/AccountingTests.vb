@@ -127,9 +127,6 @@ Public Class AccountingTests
         Assert.False(c2017._SinalNegativo)
 
         ' Up to 2016 the legacy table, without year or useful life.
-        SQL.X(BdItem.Inovar, "CREATE TABLE D_ContasPOC_Antiga_V4 (PK_ContaPOC INTEGER PRIMARY KEY AUTOINCREMENT, FK_Escola INT, Deleted BIT, CodigoConta VARCHAR(50), " &
-              "Descricao VARCHAR(255), Ativa BIT, Classificacao VARCHAR(50), ClassificacaoAA VARCHAR(50), VidaUtilInventario FLOAT, " &
-              "TipoContaReceitaDespesa VARCHAR(50), BLC_DR1 VARCHAR(50), BLC_DR2 VARCHAR(50), SinalNegativo BIT)")
         Conta(1, 0, "11", True, tabela:="D_ContasPOC_Antiga_V4")
         Dim c2016 = svc.GetContas(1, True, 2016).Single()
         Assert.Equal("11", c2016._CodigoConta)

@@ -278,6 +278,27 @@ Public Class InventarioServiceTests
     End Sub
 
     <Fact>
+    Public Sub TextColumns_CompareAsSqlServer_IgnoringCaseAndTrailingSpacesWithAccentsBesideTheirLetter()
+        Svc.GravaFornecedor(0, "Zeta Lda", "987654321", "tester")
+        Svc.GravaFornecedor(0, "Óptica Lda", "501234567", "tester")
+        Svc.GravaFornecedor(0, "eurofornece", "502345678", "tester")
+        Svc.SaveEdificio(0, "Bloco A", 0, "tester")
+
+        Assert.Equal({"eurofornece", "Óptica Lda", "Zeta Lda"}, Svc.CarregaFornecedor().Select(Function(f) f.Nome))
+        Assert.True(Svc.VerificaEdificioExiste("BLOCO A"))
+        Assert.False(Svc.ValidaNIFFornecedor("987654321 "))
+    End Sub
+
+    <Fact>
+    Public Sub GravaLocal_SaveWithoutAUserStampsCreatedAndModified()
+        Svc.GravaLocal(0, "Sala 12", 0)
+
+        Dim sala = Svc.CarregaLocal().Single()
+        Assert.Equal(Date.Today, sala.CreatedOn.Date)
+        Assert.Equal(Date.Today, sala.ModifiedOn.Date)
+    End Sub
+
+    <Fact>
     Public Sub DeletionGuards_RefuseWhatIsStillInUse()
         Svc.GravaResponsavel(0, "Rui Pinto", "111111111", "tester")
         Svc.GravaResponsavel(0, "Ana Lopes", "222222222", "tester")
