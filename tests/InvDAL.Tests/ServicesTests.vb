@@ -126,8 +126,8 @@ Public Class ActualizacoesServiceTests
 
 End Class
 
-''' <summary>J39: AnonimizadorBDs. The anon_*.sql scripts are not shipped, and the stand-in holds no
-''' procedures, so every database with a connection lacks the anonymization.</summary>
+''' <summary>J39: AnonimizadorBDs. Only anon_funcoes.sql and anon_inovar.sql are shipped, and the
+''' stand-in holds no procedures, so every database with a connection lacks the anonymization.</summary>
 Public Class AnonimizadorBDsTests
     Inherits FreshDatabase
 
@@ -154,14 +154,20 @@ Public Class AnonimizadorBDsTests
     End Sub
 
     <Fact>
-    Public Sub UpdateScripts_ReportsAMissingConnectionAndTheMissingHelperScript()
+    Public Sub UpdateScripts_ReportsAMissingConnection()
         Dim semLigacao As New AnonimizadorBDs(BdItem.AZ)
         Assert.False(semLigacao.UpdateScripts())
         Assert.Equal("AZ - ConnectionString não inicializada" & Environment.NewLine, semLigacao.Erro)
+    End Sub
 
-        Dim resultado = AnonimizadorBDs.UpdateScript(BdItem.Main)
+    <Fact>
+    Public Sub UpdateScript_FindsTheHelperScriptAndStopsAtTheStandInsFirstExec()
+        Dim resultado = AnonimizadorBDs.UpdateScript(BdItem.Inovar)
+
+        ' The helper script is embedded now, so its first EXEC is what the stand-in refuses.
         Assert.False(resultado.Item1)
-        Assert.Equal("Main - Não foi possível criar as funções de auxílio à anonimização" & Environment.NewLine, resultado.Item2)
+        Assert.StartsWith("Inovar - Mono.Data.Sqlite.SqliteException", resultado.Item2)
+        Assert.Contains("near ""EXEC"": syntax error", resultado.Item2)
     End Sub
 
 End Class
