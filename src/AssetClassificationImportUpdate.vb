@@ -85,6 +85,9 @@ Friend Class AssetClassificationImportUpdate
         Next
 
         For Each linha In linhas
+            If String.IsNullOrWhiteSpace(linha) Then
+                Continue For
+            End If
             campos = linha.Split(vbTab)
             strClassificacao = If(campos.Length >= 1, campos(0), "")
             codigos = strClassificacao.Split(".")
