@@ -45,6 +45,7 @@ Public Class ClassificacoesService
                 Next
             Next
         Catch e As Exception
+            Throw
 
         End Try
         Return result
@@ -54,9 +55,10 @@ Public Class ClassificacoesService
         Dim result As List(Of ContabilidadeDAL.DALDTOs.DTOContas) = New List(Of ContabilidadeDAL.DALDTOs.DTOContas)
         Try
             With New DAL.ContabilidadeService
-                result = .GetContas(1, True, 2017)
+                result = .GetContas(1, True, Now.Year)
             End With
         Catch ex As Exception
+            Throw
 
         End Try
 

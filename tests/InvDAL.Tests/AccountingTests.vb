@@ -87,15 +87,15 @@ Public Class AccountingTests
     End Sub
 
     <Fact>
-    Public Sub J32_ClassificacoesService_CurrentYearFlattenedAndActive2017Accounts()
+    Public Sub J32_ClassificacoesService_CurrentYearFlattenedAndActiveAccountsOfTheYear()
         ClassificacaoEconomica(1, Now.Year, "02", "01", "01", "Aquisição de bens")
         ClassificacaoEconomica(1, Now.Year, "01", "02", "01", "Abonos")
         ClassificacaoEconomica(1, Now.Year, "01", "01", "01", "Remunerações")
         ClassificacaoEconomica(2, Now.Year, "03", "01", "01", "Outra escola")
         ClassificacaoEconomica(1, Now.Year - 1, "04", "01", "01", "Ano anterior")
-        Conta(1, 2017, "31", True)
-        Conta(1, 2017, "32", False)
-        Conta(1, 2018, "33", True)
+        Conta(1, Now.Year, "31", True)
+        Conta(1, Now.Year, "32", False)
+        Conta(1, 2017, "33", True)
         Dim svc As New ClassificacoesService()
 
         Dim lista = svc.LoadClassificacoes()
