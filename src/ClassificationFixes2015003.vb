@@ -85,7 +85,7 @@ Friend Class ClassificationFixes2015003
         InovarMais.Core.SQL.X(8, sql)
         sql = "UPDATE I_ClassificacaoInventario SET Designacao='Vestuário', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO AUTOMÁTICA' WHERE Classe='113' AND Tipo='04' AND Bem='02'"
         InovarMais.Core.SQL.X(8, sql)
-        sql = "UPDATE I_ClassificacaoInventario SET Bem='01',Classificacao='1030501', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO AUTOMÁTICA' WHERE Classe='113' AND Tipo='05' AND Bem=''"
+        sql = "UPDATE I_ClassificacaoInventario SET Bem='01',Classificacao='1130501', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO AUTOMÁTICA' WHERE Classe='113' AND Tipo='05' AND Bem=''"
         InovarMais.Core.SQL.X(8, sql)
         sql = "UPDATE I_ClassificacaoInventario SET Designacao='Aparelhos de verificação', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO AUTOMÁTICA' WHERE Classe='115' AND Tipo='06' AND Bem='01'"
         InovarMais.Core.SQL.X(8, sql)
