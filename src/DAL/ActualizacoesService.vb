@@ -243,14 +243,14 @@ Namespace DAL
                 ' So ON, the inserts and OFF go in one batch, and each table is switched OFF
                 ' before the next.
                 sql = "SET IDENTITY_INSERT [dbo].[I_CodAbate] ON "
-                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (1, N'01', N'Alienação a título oneroso', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (2, N'02', N'Alienação a título gratuito', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (3, N'03', N'Furto/roubo', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (4, N'04', N'Destruição ou demolição', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (5, N'05', N'Transferência, troca ou permuta', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (6, N'06', N'Devoluções ou reversão', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (7, N'07', N'Sinistro e incêndio', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (8, N'08', N'Outros', " & Now.Date & ", N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (1, N'01', N'Alienação a título oneroso', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (2, N'02', N'Alienação a título gratuito', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (3, N'03', N'Furto/roubo', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (4, N'04', N'Destruição ou demolição', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (5, N'05', N'Transferência, troca ou permuta', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (6, N'06', N'Devoluções ou reversão', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (7, N'07', N'Sinistro e incêndio', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (8, N'08', N'Outros', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= " SET IDENTITY_INSERT [dbo].[I_CodAbate] OFF"
                 ExecuteSQL(ProviderName, sql)
             End If
@@ -260,10 +260,10 @@ Namespace DAL
             Dim data1 As DataTable = UtilService.GetDataSet(ProviderName, sql).Tables(0)
             If data1.Rows.Count = 0 Then
                 sql = "SET IDENTITY_INSERT [dbo].[I_CodAlteracao] ON "
-                sql &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (1, N'AV', N'Acréscimo de vida útil', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (2, N'GR', N'Acréscimo de valor com ou sem acréscimo de vida útil, por força de grandes reparações ou beneficiações', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (3, N'DE', N'Desvalorização excepcional por razões de obsolescência, deterioração, etc', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (4, N'VE', N'Valorização excepcional, por razões de mercado', " & Now.Date & ", N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (1, N'AV', N'Acréscimo de vida útil', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (2, N'GR', N'Acréscimo de valor com ou sem acréscimo de vida útil, por força de grandes reparações ou beneficiações', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (3, N'DE', N'Desvalorização excepcional por razões de obsolescência, deterioração, etc', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (4, N'VE', N'Valorização excepcional, por razões de mercado', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= " SET IDENTITY_INSERT [dbo].[I_CodAlteracao] OFF"
                 ExecuteSQL(ProviderName, sql)
             End If
@@ -273,15 +273,15 @@ Namespace DAL
             Dim data2 As DataTable = UtilService.GetDataSet(ProviderName, sql).Tables(0)
             If data2.Rows.Count = 0 Then
                 sql = "SET IDENTITY_INSERT [dbo].[I_CodAquisicao] ON "
-                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (1, N'01', N'Aquisição compra', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (2, N'02', N'Aquisição por cessão a título definitivo', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (3, N'03', N'Aquisição de transferênsia, troca ou permuta', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (4, N'04', N'Aquisição de expropriação', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (5, N'05', N'Aquisição por doações, herança, legados ou perdido a favor do Estado', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (6, N'06', N'Aquisição por dação em cumprimento', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (7, N'07', N'Locação', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (8, N'08', N'Aquisição por reversão', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (9, N'09', N'Outros', " & Now.Date & ", N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (1, N'01', N'Aquisição compra', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (2, N'02', N'Aquisição por cessão a título definitivo', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (3, N'03', N'Aquisição de transferênsia, troca ou permuta', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (4, N'04', N'Aquisição de expropriação', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (5, N'05', N'Aquisição por doações, herança, legados ou perdido a favor do Estado', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (6, N'06', N'Aquisição por dação em cumprimento', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (7, N'07', N'Locação', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (8, N'08', N'Aquisição por reversão', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (9, N'09', N'Outros', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= "SET IDENTITY_INSERT [dbo].[I_CodAquisicao] OFF"
                 ExecuteSQL(ProviderName, sql)
             End If
@@ -291,15 +291,15 @@ Namespace DAL
             Dim data3 As DataTable = UtilService.GetDataSet(ProviderName, sql).Tables(0)
             If data3.Rows.Count = 0 Then
                 sql = "SET IDENTITY_INSERT [dbo].[I_Actividade] ON "
-                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (1, 191, " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (2, 192, " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (3, 193, " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (4, 194, " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (5, 195, " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (6, 196, " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (7, 197, " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (8, 198, " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (9, 199, " & Now.Date & ", N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (1, 191, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (2, 192, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (3, 193, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (4, 194, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (5, 195, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (6, 196, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (7, 197, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (8, 198, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (9, 199, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= " SET IDENTITY_INSERT [dbo].[I_Actividade] OFF"
                 ExecuteSQL(ProviderName, sql)
             End If
@@ -309,10 +309,10 @@ Namespace DAL
             Dim data4 As DataTable = UtilService.GetDataSet(ProviderName, sql).Tables(0)
             If data4.Rows.Count = 0 Then
                 sql = "SET IDENTITY_INSERT [dbo].[I_TipoDespesaAquisicao] ON "
-                sql &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) VALUES (1, N'Custo Aquisição', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) VALUES (2, N'Custo Produção', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) VALUES (3, N'Justo Valor', " & Now.Date & ", N'INOVAR-MIRETEC') "
-                sql &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) VALUES (4, N'Despesas Incluidas', " & Now.Date & ", N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) VALUES (1, N'Custo Aquisição', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) VALUES (2, N'Custo Produção', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) VALUES (3, N'Justo Valor', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
+                sql &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) VALUES (4, N'Despesas Incluidas', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= " SET IDENTITY_INSERT [dbo].[I_TipoDespesaAquisicao] OFF"
                 ExecuteSQL(ProviderName, sql)
             End If
@@ -348,7 +348,7 @@ Namespace DAL
             For Each row As DataRow In data.Rows
                 Dim id As Integer = CInt(row("Pk_ClassificacaoInventario"))
                 ' A rate of 0 or a missing value is skipped, which also avoids dividing by zero.
-                Dim taxaAmort As Integer = row.Try("TaxaAmortizacao", 0)
+                Dim taxaAmort As Double = row.Try("TaxaAmortizacao", 0.0)
                 If taxaAmort = Nothing Then
                     Continue For
                 End If
@@ -430,7 +430,7 @@ Namespace DAL
                 ' Actualizacao_2010_05 later derives VidaUtil from the rate.
                 sql = sql & "INSERT INTO I_ClassificacaoInventario " &
                             "(Classe, Tipo, Bem, Designacao, TaxaAmortizacao, VidaUtil, Classificacao, CreatedOn, CreatedBy) " &
-                            "VALUES ('" & Classe_ & "', '" & Tipo_ & "', '" & Bem_ & "', '" & Designacao & "', " & TaxaAmortizacao.Replace(",", ".") & ", " & Classificacao_ & ", " & ClasseInventario & ", " & Now.Date & ", 'INOVAR-MIRETEC'); "
+                            "VALUES ('" & Classe_ & "', '" & Tipo_ & "', '" & Bem_ & "', '" & Designacao & "', " & TaxaAmortizacao.Replace(",", ".") & ", " & Classificacao_ & ", '" & ClasseInventario & "', '" & Now.Date.ToString("yyyyMMdd") & "', 'INOVAR-MIRETEC'); "
             Next
             ' All rows go to the server as one batch.
             ExecuteSQL(ProviderName, sql)
@@ -480,9 +480,9 @@ Namespace DAL
         Public Function GravaVersao(ByVal Versao As String) As Boolean
             Dim sql As String
 
-            ' The duplicate check looks at Versao alone, not FK_Escola. Once any school has
-            ' recorded a version, no row is added for another school, and False is returned.
-            sql = "SELECT Versao FROM D_Versao WHERE Versao = '" & Replace(Versao, "'", "''") & "'"
+            ' The duplicate check looks at Versao and FK_Escola. Once this school has
+            ' recorded a version, no row is added again, and False is returned.
+            sql = "SELECT Versao FROM D_Versao WHERE Versao = '" & Replace(Versao, "'", "''") & "' AND FK_Escola = " & fkEscola
 
             If GetDataSet(ProviderName, sql).Tables(0).Rows.Count > 0 Then
                 Return False
@@ -720,8 +720,11 @@ Namespace DAL
             Dim sqlConnection1 As New SqlClient.SqlConnection(connectionString)
             Dim cmd As New SqlClient.SqlCommand(query, sqlConnection1)
             sqlConnection1.Open()
-            cmd.ExecuteNonQuery()
-            sqlConnection1.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                sqlConnection1.Close()
+            End Try
         End Sub
 
         Public Function GetDataSet(ByVal connectionString As String, ByVal query As String) As DataSet
