@@ -49,10 +49,17 @@ Public Class AnonimizadorBDs
             If Not TemAcesso(bd) Then
                 Run = False
                 _Erro &= DaErroFormatado(bd, "ConnectionString não inicializada")
-            ElseIf forcar OrElse Not JaCorreu(bd) Then
-                ' And does not short-circuit, so every database is still tried after an earlier
-                ' one fails. The result is False if any failed.
-                Run = Anonimiza(bd) And Run
+            Else
+                Try
+                    If forcar OrElse Not JaCorreu(bd) Then
+                        ' And does not short-circuit, so every database is still tried after an earlier
+                        ' one fails. The result is False if any failed.
+                        Run = Anonimiza(bd) And Run
+                    End If
+                Catch ex As Exception
+                    Run = False
+                    _Erro &= DaErroFormatado(bd, ex.ToString)
+                End Try
             End If
         Next
     End Function

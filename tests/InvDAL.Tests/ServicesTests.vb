@@ -154,6 +154,15 @@ Public Class AnonimizadorBDsTests
     End Sub
 
     <Fact>
+    Public Sub Run_ReportsADatabaseItCannotOpenAndGoesOnToTheNext()
+        Dim anonimizador As New AnonimizadorBDs({BdItem.ContabilidadeEscola, BdItem.Main})
+
+        Assert.False(anonimizador.Run())
+        Assert.StartsWith("Contabilidade Escola - Mono.Data.Sqlite.SqliteException", anonimizador.Erro)
+        Assert.EndsWith("Main - Não têm um script de anonimização" & Environment.NewLine, anonimizador.Erro)
+    End Sub
+
+    <Fact>
     Public Sub UpdateScripts_ReportsAMissingConnection()
         Dim semLigacao As New AnonimizadorBDs(BdItem.AZ)
         Assert.False(semLigacao.UpdateScripts())
