@@ -31,7 +31,7 @@ Public Class D_VersaoCollection
                     Dim val As Object = pi.GetValue(o, Nothing)
                     Select Case w.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 removeItem = True
                             End If
                     End Select
