@@ -43,7 +43,7 @@ Partial Public Class I_EntidadeCollection
                         Case SubSonic.Comparison.Equals
                             ' Object.Equals on boxed values also compares their types, so an
                             ' Integer property never equals a Long parameter of the same number.
-                            If Not val.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(val, where.ParameterValue) Then
                                 remove = True
                             End If
                             Exit Select
