@@ -24,7 +24,7 @@ Public Class I_AmortizacaoCollection
           Dim objectValue As Object = propInfo.GetValue(item, Nothing)
           Select Case column.Comparison
             Case Comparison.Equals
-              If Not objectValue.Equals(column.ParameterValue) Then
+              If Not Object.Equals(objectValue, column.ParameterValue) Then
                 removeItem = True
               End If
               Exit Select
