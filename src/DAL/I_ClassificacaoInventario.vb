@@ -44,7 +44,7 @@ Namespace DAL
                             Case Comparison.Equals
                                 ' Here isMatch means the item fails the condition. For example,
                                 ' with Classe = "A", an item whose Classe is "B" is removed.
-                                If Not colValue.Equals(compareTo) Then
+                                If Not Object.Equals(colValue, compareTo) Then
                                     isMatch = True
                                 End If
                         End Select
