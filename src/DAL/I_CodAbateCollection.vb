@@ -36,7 +36,7 @@ Namespace DAL
                             Case Comparison.Equals
                                 ' A value that differs from the condition marks the item for
                                 ' removal.
-                                If Not colValue.Equals(compareTo) Then
+                                If Not Object.Equals(colValue, compareTo) Then
                                     isMatch = True
                                 End If
                         End Select
