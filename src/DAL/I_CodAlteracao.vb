@@ -38,7 +38,7 @@ Public Class I_CodAlteracaoCollection
                     Case Comparison.Equals
                         ' Object.Equals also compares types. An Integer property 5 tested against
                         ' a Long parameter 5 is not equal, so that item is removed.
-                        shouldRemove = Not val.Equals(whereItem.ParameterValue)
+                        shouldRemove = Not Object.Equals(val, whereItem.ParameterValue)
                         Exit Select
                     End Select
                 End If
