@@ -32,7 +32,7 @@ Public Class I_CodAquisicaoCollection
                     Dim val = prop.GetValue(item, Nothing)
                     Select Case whereItem.Comparison
                     Case Comparison.Equals
-                        shouldRemove = Not val.Equals(whereItem.ParameterValue)
+                        shouldRemove = Not Object.Equals(val, whereItem.ParameterValue)
                         Exit Select
                     End Select
                 End If
