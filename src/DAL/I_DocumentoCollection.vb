@@ -27,7 +27,7 @@ Namespace DAL
                             ' Only Equals conditions can remove an item. Other comparisons are
                             ' ignored.
                             Case SubSonic.Comparison.Equals
-                                If Not val.Equals(wItem.ParameterValue) Then
+                                If Not Object.Equals(val, wItem.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select
