@@ -29,7 +29,7 @@ Public Class I_EdificioCollection
                     Case Comparison.Equals
                         ' Only equality conditions filter. An item is removed at the first one it
                         ' fails, and other comparisons are ignored.
-                        If Not val.Equals(ptWhere.ParameterValue) Then
+                        If Not Object.Equals(val, ptWhere.ParameterValue) Then
                             found = True
                         End If
                 End Select
