@@ -37,7 +37,7 @@ Public Class I_InventarioAbateCollection
                             ' Equals on boxed values also compares types: an Integer 5 does not
                             ' equal a Long 5, so the parameter must have the property's type to
                             ' match.
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 foundMatch = True
                             End If
                     End Select
