@@ -30,7 +30,7 @@ Public Class I_InventarioAquisicaoCollection
                     ' Only Equals conditions can remove an item. Any other comparison keeps it.
                     Select Case Where.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not value.Equals(Where.ParameterValue) Then
+                            If Not Object.Equals(value, Where.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
