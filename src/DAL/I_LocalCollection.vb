@@ -36,7 +36,7 @@ Namespace DAL
                         ' Only Equals is evaluated. An item under any other comparison is kept.
                         Select Case wh.Comparison
                             Case Comparison.Equals
-                                If Not value.Equals(wh.ParameterValue) Then
+                                If Not Object.Equals(value, wh.ParameterValue) Then
                                     shouldDelete = True
                                 End If
                         End Select
