@@ -32,7 +32,7 @@ Namespace DAL
 						' never removes an item.
 						Select Case test.Comparison
 							Case SubSonic.Comparison.Equals
-								If Not val.Equals(test.ParameterValue) Then
+								If Not Object.Equals(val, test.ParameterValue) Then
 									compare = True
 								End If
 						End Select
