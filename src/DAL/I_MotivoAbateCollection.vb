@@ -33,7 +33,7 @@ Public Class I_MotivoAbateCollection
 						' a boxed Integer 5 does not equal a Long 5.
 						Select Case w.Comparison
 							Case Comparison.Equals
-								If Not val.Equals(w.ParameterValue) Then
+								If Not Object.Equals(val, w.ParameterValue) Then
 									remove = True
 								End If
 						End Select
