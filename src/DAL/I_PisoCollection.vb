@@ -20,7 +20,7 @@ Public Class I_PisoCollection
                     Dim columnValue As Object = test.GetValue(item, Nothing)
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            If Not columnValue.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(columnValue, w.ParameterValue) Then
                                 removeItem = True
                             End If
                     End Select
