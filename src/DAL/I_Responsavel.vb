@@ -42,7 +42,7 @@ Namespace DAL
                                 ' Integer property compared with a Long 5 is unequal even though
                                 ' both are 5, so the item is removed. Values come from the typed
                                 ' getters, so a null CreatedOn compares as 1900-01-01.
-                                If Not val.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(val, w.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
