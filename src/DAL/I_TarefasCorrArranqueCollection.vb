@@ -32,7 +32,7 @@ Namespace DAL
                         Dim val As Object = propInfo.GetValue(item, Nothing)
                         Select Case varWhere.Comparison
                             Case Comparison.Equals
-                                If Not val.Equals(varWhere.ParameterValue) Then
+                                If Not Object.Equals(val, varWhere.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select
