@@ -319,7 +319,7 @@ Public Class ImpressoesService
 
                 Dim vCodigoAlteracao As String
                 Dim vAnoAlteracao As String
-                Dim vValorAlteracao As Integer
+                Dim vValorAlteracao As Double
                 Dim vTabAlteracao = DaUtilmaAlteracaoDoAno(vPk_Inventario, Ano)
                 vAnoAlteracao = ""
                 vCodigoAlteracao = ""
@@ -330,7 +330,7 @@ Public Class ImpressoesService
                         vAnoAlteracao = CStr(CDate(vTabAlteracao.Rows(0)(3)).Year)
                     End If
                     If (vTabAlteracao.Rows(0)(4) IsNot DBNull.Value) Then
-                        vValorAlteracao = CInt(vTabAlteracao.Rows(0)(4))
+                        vValorAlteracao = CDbl(vTabAlteracao.Rows(0)(4))
                     End If
                 End If
 
@@ -845,7 +845,7 @@ Public Class ImpressoesService
                 End If
 
                 For Each ll In ListaAmortizacao
-                    If (ll.Data.Year >= Ano) Then
+                    If (ll.Data.Year < Ano) Then
                         vlAmortizacaoPrevia = vlAmortizacaoPrevia + ll.ValorAmortizacao
                     End If
                 Next
@@ -912,9 +912,9 @@ Public Class ImpressoesService
 
                 'RECEITA
                 Diminuicao_total = vAcrescimoAquisicoes + vacrescimoReavaliacao
-                DiminuicaoTaxaAmortizacao = ClasseInventario.TaxaAmortizacao + vacrescimoReparacional + vabate.Receita
+                DiminuicaoTaxaAmortizacao = vlAmortizacaoAtual + vacrescimoReparacional + vabate.Receita
 
-                PatrimonioFinalBruto = AcrescimoTotal + Diminuicao_total - vabate.Receita - vacrescimoReparacional
+                PatrimonioFinalBruto = AcrescimoTotal - vabate.Receita
                 PatrimonioFinalLiquido = PatrimonioFinalBruto - vlAmortizacaoPrevia
 
 
@@ -923,7 +923,7 @@ Public Class ImpressoesService
 
                 Tab.Rows.Add(CodClass, CodTipoBem, CodBem, ClasseInventario.Designacao, AcrescimoTotal, PatrimonioInicialLiquido,
                              vInventarioAquisicao.Valor, vAcrescimoAquisicoes, vacrescimoReavaliacao, Diminuicao_total,
-                             vabate.Receita, vacrescimoReparacional, ClasseInventario.TaxaAmortizacao,
+                             vabate.Receita, vacrescimoReparacional, vlAmortizacaoAtual,
                              vlAmortizacaoPrevia, DiminuicaoTaxaAmortizacao, PatrimonioFinalBruto, PatrimonioFinalLiquido,
                              vvalorizacao_Bruto, vvalorizacao_Liquido)
             End If
@@ -1043,13 +1043,12 @@ Public Class ImpressoesService
                     If Calculo < Calculo1 Then
                         Calculo1 = Calculo1 + Calculo
                         Calculo = 0
-                        Exit For
                     End If
 
                 End If
                 ListaAmortizacao.Add(New InvDAL.Dto.DTOAmortizacao(New Date(AmortizacaoDoInv.Data.Year, 12, 31), "", "", 0, 0, Persant, Calculo1, Calculo))
                 'valor saldo
-                AlteracaoSaldo = AmortizacaoDoInv.ValorBruto
+                AlteracaoSaldo = Calculo
                 If (Calculo = 0) Then Exit For
 
             Else
@@ -1110,7 +1109,7 @@ Public Class ImpressoesService
                          New SubSonic.Aggregate(I_InventarioAlteracao.VidaUtilColumn, "VidaUtil", SubSonic.AggregateFunction.GroupBy),
                          New SubSonic.Aggregate(I_InventarioAlteracao.TaxaAmortisacaoColumn, "TaxaAmortisacao", SubSonic.AggregateFunction.GroupBy),
                          New SubSonic.Aggregate(I_InventarioAlteracao.DataColumn, SubSonic.AggregateFunction.Max)
-                         ).From(I_InventarioAlteracao.Schema).Where(I_InventarioAlteracao.Columns.Fk_Inventario).IsEqualTo(Pk_Inventario).ExecuteSingle(Of I_InventarioAlteracao)()
+                         ).From(I_InventarioAlteracao.Schema).Where(I_InventarioAlteracao.Columns.Fk_Inventario).IsEqualTo(Pk_Inventario).OrderDesc(I_InventarioAlteracao.Columns.Data, I_InventarioAlteracao.Columns.Pk_InventarioAlteracao).ExecuteSingle(Of I_InventarioAlteracao)()
     End Function
 
 #End Region

@@ -162,11 +162,12 @@ Public Class ImpressoesServiceTests
         Inv.GravaInventarioAlteracao(0, item.Pk_Inventario, 3, New Date(2019, 4, 1), -100, 4, 25, "tester")
         Inv.GravaInventarioAbate(0, item.Pk_Inventario, codAb, New Date(2023, 1, 10), 40, "R-01", 0, "tester")
 
-        ' Amortization: 250 in 2018, then 25% of 1000 + 400 = 350 a year 2019-2022; the map sums the
-        ' years from 2020 on (1050). Bruto 1000 + 400 = 1400; final 1400 + 500 - 40 + 100 = 1960.
+        ' Amortization: 250 in 2018 leaves 750; with the 2019 alterations the base is 750 + 400 = 1150,
+        ' and 25% of it is 287.5 a year. The years before 2020 sum to 537.5. Bruto 1000 + 400 = 1400;
+        ' final 1400 - 40 = 1360. Diminuições: 287.5 - 100 + 40 = 227.5.
         Dim t = Svc.ImprimirMapaF004(2020)
         Assert.Equal(1, t.Rows.Count)
-        Assert.Equal(New Object() {"431", "01", "001", "Computador", 1400.0, 350.0, 1000.0, 300.0, 200.0, 500.0, 40.0, -100.0, 25.0, 1050.0, -35.0, 1960.0, 910.0, 560.0, 560.0},
+        Assert.Equal(New Object() {"431", "01", "001", "Computador", 1400.0, 862.5, 1000.0, 300.0, 200.0, 500.0, 40.0, -100.0, 287.5, 537.5, 227.5, 1360.0, 822.5, -40.0, -40.0},
                      t.Rows(0).ItemArray)
     End Sub
 
@@ -223,6 +224,23 @@ Public Class ImpressoesServiceTests
         ' Written off by the year, the item never reaches F002_Alteracao's alteration query (the
         ' part that needs SQL Server).
         Assert.Empty(Svc.ImprimirMapaF002_Alteracao(2022).Rows)
+    End Sub
+
+    <Fact>
+    Public Sub Maps_Alterations_AFirstYearThatEndsTheAmortizationIsKept_TheLatestCodeIsNamed()
+        Dim cls = GravaClassificacao("43101001", "Computador", 20, 5)
+        CodigosAlteracao()
+        ' At 60%, the 2020 alteration amortizes the whole 1000 + 200 within that year.
+        Dim curto = GravaItem(1, "Portátil", New Date(2020, 3, 15), 1000, cls.Pk_ClassificacaoInventario)
+        ValorBruto(curto.Pk_Inventario, 1000)
+        Inv.GravaAlteracaoDoInventario(0, curto.Pk_Inventario, 1, New Date(2020, 6, 1), 200, 2, 60)
+        Dim menos = GravaItem(2, "Monitor", New Date(2021, 3, 15), 1000, cls.Pk_ClassificacaoInventario, fkCodAquisicao:=CodAquisicao("AQ1", "Compra directa"))
+        ValorBruto(menos.Pk_Inventario, 1000)
+        Inv.GravaAlteracaoDoInventario(0, menos.Pk_Inventario, 3, New Date(2022, 6, 1), -300, 5, 20)
+        Inv.GravaAlteracaoDoInventario(0, menos.Pk_Inventario, 2, New Date(2022, 9, 1), 100, 5, 20)
+
+        Assert.Equal(1200.0, Svc.ImprimirMapaF004(2020).Rows.Cast(Of DataRow)().Single()("Amortizacoes_DoExercicio"))
+        Assert.Equal("A2", Svc.ImprimirMapaF003_DeDiminuicao(2023).Rows.Cast(Of DataRow)().Single()("TipoVariacao"))
     End Sub
 
     <Fact>
