@@ -32,7 +32,7 @@ Public Class I_ActividadeCollection
               ' Object.Equals needs matching types: a boxed Long 5 does not equal the Integer 5
               ' returned by Actividade, so that item is removed. A null Actividade reads as 0, so
               ' filtering on 0 also keeps rows whose Actividade is null.
-              If Not objectValue.Equals(column.ParameterValue) Then
+              If Not Object.Equals(objectValue, column.ParameterValue) Then
                 removeItem = True
               End If
               Exit Select
