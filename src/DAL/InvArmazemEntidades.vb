@@ -36,7 +36,7 @@ Namespace DAL
 								' An item is dropped when its value differs from the criterion
 								' value. For example, with a criterion NIF = "123", a supplier
 								' whose NIF is "456" is removed and one whose NIF is "123" stays.
-								If Not val.Equals(col.ParameterValue) Then
+								If Not Object.Equals(val, col.ParameterValue) Then
 									isMatch = True
 								End If
 								Exit Select
