@@ -30,7 +30,7 @@ Public Class I_InventarioVidaUtilCollection
                         Case Comparison.Equals
                             ' Compares boxed values, so the parameter must have the property's
                             ' exact type. For example, Integer 5 does not equal Long 5.
-                            If Not val.Equals(whereClause.ParameterValue) Then
+                            If Not Object.Equals(val, whereClause.ParameterValue) Then
                                 shouldRemove = True
                             End If
                     End Select
