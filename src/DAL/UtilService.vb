@@ -171,12 +171,16 @@ Public Class UtilService
         Dim connection As New SqlClient.SqlConnection(connectionString)
         ' Create the command (using the specified query and connection)
         Dim command As New SqlClient.SqlCommand(query, connection)
-        ' Open the connection to the database 
-        connection.Open()
-        ' Execute the command
-        command.ExecuteNonQuery()
-        ' Close the connection
-        connection.Close()
+        Try
+            ' Open the connection to the database 
+            connection.Open()
+            ' Execute the command
+            command.ExecuteNonQuery()
+        Finally
+            ' Close the connection
+            connection.Close()
+            command.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -359,7 +363,7 @@ Public Class UtilService
             End If
             OutString += If(OutString = "(", "", ", ") & Value
         Next
-        Return OutString + If(ValuesToInclude = "", "", ", " + ValuesToInclude) + ")"
+        Return OutString + If(ValuesToInclude = "", "", If(OutString = "(", "", ", ") + ValuesToInclude) + ")"
     End Function
 
     Public Shared Function CDouble(ByVal Valor As String) As Double

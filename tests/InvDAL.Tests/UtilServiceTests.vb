@@ -91,6 +91,7 @@ Public Class UtilServiceHelperTests
         Assert.Equal("(1, 3, 9)", UtilService.BuildIN(New Object() {1, "", 3}, "9"))
         Assert.Equal("(1, 3)", UtilService.BuildIN(New Object() {1, "", 3}))
         Assert.Equal("()", UtilService.BuildIN(New Integer() {}))
+        Assert.Equal("(9)", UtilService.BuildIN(New Object() {""}, "9"))
     End Sub
 
     <Fact>
