@@ -22,7 +22,7 @@ Namespace DAL
                                 ' Object.Equals also compares the boxed types, so an Integer value
                                 ' never matches a Long parameter. Other comparison kinds never
                                 ' cause a removal.
-                                If Not thisValue.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(thisValue, w.ParameterValue) Then
                                     bRemove = True
                                 End If
                                 Exit Select
