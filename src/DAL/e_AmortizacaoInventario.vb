@@ -44,7 +44,7 @@ Namespace DAL
 								' bMatch becomes True when the value differs. Boxed Equals also
 								' compares types, so an Integer property of 5 against a Long
 								' parameter of 5 counts as different and the item is dropped.
-								If Not val.Equals(w.ParameterValue) Then
+								If Not Object.Equals(val, w.ParameterValue) Then
 									bMatch = True
 								End If
 								Exit Select
