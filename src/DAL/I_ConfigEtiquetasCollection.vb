@@ -21,7 +21,7 @@ Public Class I_ConfigEtiquetasCollection
                     ' place.
                     Select Case condition.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not value.Equals(condition.ParameterValue) Then
+                            If Not Object.Equals(value, condition.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

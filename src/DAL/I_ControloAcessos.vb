@@ -29,7 +29,7 @@ Namespace DAL
 						Dim value As Object = val.GetValue(item, Nothing)
 						Select Case w.Comparison
 							Case Comparison.Equals
-								If Not value.Equals(w.ParameterValue) Then
+								If Not Object.Equals(value, w.ParameterValue) Then
 									bRemove = True
 								End If
 						End Select

@@ -26,7 +26,7 @@ Public Class I_ErrosConferenciasLogCollection
                     ' an item.
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            If Not compare.Equals(w.ParameterValue) Then remove = True
+                            If Not Object.Equals(compare, w.ParameterValue) Then remove = True
                     End Select
                 End If
                 If remove Then

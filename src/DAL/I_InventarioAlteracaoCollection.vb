@@ -32,7 +32,7 @@ Public Class I_InventarioAlteracaoCollection
                         Case Comparison.Equals
                             ' Boxed Equals also compares types, so the parameter must have the
                             ' property's type.
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 foundMatch = True
                             End If
                     End Select

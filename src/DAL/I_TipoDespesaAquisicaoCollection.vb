@@ -21,7 +21,7 @@ Public Class I_TipoDespesaAquisicaoCollection
                     ' condition; other comparison types never remove anything.
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

@@ -498,7 +498,7 @@ Namespace DAL
 
 						Select Case col.Comparison
 							Case SubSonic.Comparison.Equals
-								If Not val.Equals(col.ParameterValue) Then
+								If Not Object.Equals(val, col.ParameterValue) Then
 									isMatch = True
 								End If
 								Exit Select
@@ -898,7 +898,7 @@ Namespace DAL
 
 						Select Case col.Comparison
 							Case SubSonic.Comparison.Equals
-								If Not val.Equals(col.ParameterValue) Then
+								If Not Object.Equals(val, col.ParameterValue) Then
 									isMatch = True
 								End If
 								Exit Select

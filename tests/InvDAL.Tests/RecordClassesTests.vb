@@ -69,10 +69,12 @@ Public Class RecordClassesTests
     <Fact>
     Public Sub Filter_KeepsTheRecordsThatMatchTheWhereAndDropsTheOthers()
         Dim etiquetas As New I_ConfigEtiquetasCollection()
-        etiquetas.Add(New I_ConfigEtiquetas() With {.Colunas = 2})
+        etiquetas.Add(New I_ConfigEtiquetas() With {.Colunas = 2, .CreatedBy = "tester"})
+        etiquetas.Add(New I_ConfigEtiquetas() With {.Colunas = 3, .CreatedBy = "tester"})
+        ' A record without CreatedBy holds Nothing there, and it is dropped.
         etiquetas.Add(New I_ConfigEtiquetas() With {.Colunas = 3})
 
-        Dim filtradas = etiquetas.Where(I_ConfigEtiquetas.Columns.Colunas, 3).Filter()
+        Dim filtradas = etiquetas.Where(I_ConfigEtiquetas.Columns.Colunas, 3).Where(I_ConfigEtiquetas.Columns.CreatedBy, "tester").Filter()
 
         Assert.Same(etiquetas, filtradas)
         Assert.Equal(3, filtradas.Single().Colunas)
