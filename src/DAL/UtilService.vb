@@ -25,7 +25,7 @@ Public Class UtilService
             Dim digVer As Integer = Right(NIF, 1)
             Dim tempStr As String = NIF
             Dim soma As Integer = 0
-            For i As Integer = CInt(2) To CInt(9)
+            For i As Integer = 2 To 9
                 soma = soma + (i * CInt(Mid(tempStr, i - 1, 1)))
             Next
             Dim divInt As Integer = soma Mod 11
@@ -277,37 +277,36 @@ Public Class UtilService
             Dim ano As Integer = 0
             If Not InStr(Data, "-", CompareMethod.Text) = 0 Then
                 a = Split(Data, "-")
-                ' New Date takes year, month, day, so dia carries the four-digit year and ano the
-                ' day. Example: "31-08-2009" gives dia 2009, mes 8, ano 31. Mid keeps four
-                ' characters, so a trailing time is dropped.
+                ' Example: "31-08-2009" gives ano 2009, mes 8, dia 31. Mid keeps four characters, so
+                ' a trailing time is dropped.
                 If CInt(a(0)) > 100 Then
-                    ano = CInt(a(2))
+                    dia = CInt(a(2))
                     mes = CInt(a(1))
                     If Len(a(0)) > 4 Then
-                        dia = CInt(Mid(a(0), 1, 4))
+                        ano = CInt(Mid(a(0), 1, 4))
                     Else
-                        dia = CInt(a(0))
+                        ano = CInt(a(0))
                     End If
                 Else
-                    ano = CInt(a(0))
+                    dia = CInt(a(0))
                     mes = CInt(a(1))
                     If Len(a(2)) > 4 Then
-                        dia = CInt(Mid(a(2), 1, 4))
+                        ano = CInt(Mid(a(2), 1, 4))
                     Else
-                        dia = CInt(a(2))
+                        ano = CInt(a(2))
                     End If
                 End If
-                Return (New Date(dia, mes, ano))
+                Return (New Date(ano, mes, dia))
             ElseIf Not InStr(Data, "/", CompareMethod.Text) = 0 Then
                 b = Split(Data, "/")
                 If Len(b(2)) > 4 Then
-                    dia = CInt(Mid(b(2), 1, 4))
+                    ano = CInt(Mid(b(2), 1, 4))
                 Else
-                    dia = CInt(b(2))
+                    ano = CInt(b(2))
                 End If
                 ' Slash input is read as month/day/year. Example: "08/31/2009" gives 31 August
                 ' 2009.
-                Return (New Date(dia, CInt(b(0)), CInt(b(1))))
+                Return (New Date(ano, CInt(b(0)), CInt(b(1))))
             Else
                 ' Nothing for a Date means 01-01-0001.
                 Return Nothing
