@@ -37,8 +37,8 @@ Friend Class AssetClassificationImportUpdate
         Dim strClasse As String
         Dim strTipo As String
         Dim strBem As String
-        Dim strClass As String
-        Dim strDesig As String
+        Dim strDesignacao As String
+        Dim strTaxa As String
         Dim campos As String()
         Dim codigos As String()
         Dim strClassificadorCompleto As String
@@ -95,15 +95,15 @@ Friend Class AssetClassificationImportUpdate
             strClasse = If(codigos.Length >= 1, codigos(0).PadLeft(3).EscapeToSql, "")
             strTipo = If(codigos.Length >= 2, codigos(1).PadLeft(2).EscapeToSql, "")
             strBem = If(codigos.Length >= 3, codigos(2).PadLeft(2).EscapeToSql, "")
-            strClass = If(campos.Length >= 2, campos(1).EscapeToSql, "")
+            strDesignacao = If(campos.Length >= 2, campos(1).EscapeToSql, "")
             ' The third column is the rate. A decimal comma becomes a point so it can go into SQL
             ' as a number: "12,5" becomes 12.5.
-            strDesig = If(campos.Length >= 3, campos(2).Replace(",", ".").Trim, "0")
+            strTaxa = If(campos.Length >= 3, campos(2).Replace(",", ".").Trim, "0")
             strClassificadorCompleto = (strClasse & strTipo & strBem).EscapeToSql()
             ' Every imported row gets a useful life of 20. No column in the file sets it.
             intVidaUtil = 20
-            If IsNumeric(strDesig) = False Then
-                strDesig = "0"
+            If IsNumeric(strTaxa) = False Then
+                strTaxa = "0"
             End If
 
 
@@ -114,8 +114,8 @@ Friend Class AssetClassificationImportUpdate
             End If
 
             strSQL = "INSERT INTO I_ClassificacaoInventario (Classe,Tipo,Bem,Designacao,TaxaAmortizacao,VidaUtil,Classificacao,CreatedOn,ModifiedOn,CreatedBy,ModifiedBy) "
-            ' strDesig goes in unquoted, as a numeric literal. The other values are quoted.
-            strSQL &= "VALUES ('" & strClasse & "','" & strTipo & "','" & strBem & "','" & strClass & "'," & strDesig & "," & intVidaUtil & ",'" & strClassificadorCompleto & "',GETDATE(),GETDATE(),'Atualização Inovar','Atualização Inovar')"
+            ' strTaxa goes in unquoted, as a numeric literal. The other values are quoted.
+            strSQL &= "VALUES ('" & strClasse & "','" & strTipo & "','" & strBem & "','" & strDesignacao & "'," & strTaxa & "," & intVidaUtil & ",'" & strClassificadorCompleto & "',GETDATE(),GETDATE(),'Atualização Inovar','Atualização Inovar')"
 
 
             InovarMais.Core.SQL.X(InovarMais.Core.Shared.BdItem.Inovar, strSQL)
