@@ -72,15 +72,15 @@ Public Class ImpressoesService
 
         End Select
 
-        Dim vValorResidual As Double = 0
+        Dim vAmortizacaoAnual As Double = 0
         Dim vVidaUtil As Double = 0
-        Dim vDataAlteracao As Double = 0
-        Dim vValorAlteracoes As String = ""
+        Dim vValorAlteracao As Double = 0
+        Dim vMesAnoAlteracao As String = ""
         If (Not InventarioAlteracao Is Nothing) Then
-            vValorResidual = (InventarioAlteracao.TaxaAmortisacao * InventarioAquisicao.Valor) / 100
+            vAmortizacaoAnual = (InventarioAlteracao.TaxaAmortisacao * InventarioAquisicao.Valor) / 100
             vVidaUtil = InventarioAlteracao.VidaUtil
-            vDataAlteracao = InventarioAlteracao.ValorAlteracao
-            vValorAlteracoes = (InventarioAlteracao.Data.Month & "-" & InventarioAlteracao.Data.Year)
+            vValorAlteracao = InventarioAlteracao.ValorAlteracao
+            vMesAnoAlteracao = (InventarioAlteracao.Data.Month & "-" & InventarioAlteracao.Data.Year)
 
 
         End If
@@ -94,25 +94,24 @@ Public Class ImpressoesService
             End If
         End If
 
-        Dim vFuncao1 As String = ""
-        Dim vFuncao2 As String = ""
-        Dim vFuncao3 As String = ""
-        Dim vFuncao4 As String = ""
+        Dim vEdificio As String = ""
+        Dim vPiso As String = ""
+        Dim vSala As String = ""
 
-        Dim Local1 As New I_Edificio(Inventario.FK_Edificio)
-        Dim Actividade1 As New I_Piso(Inventario.FK_Piso)
-        Dim Actividade2 As New I_Sala(Inventario.FK_Sala)
+        Dim Edificio As New I_Edificio(Inventario.FK_Edificio)
+        Dim Piso As New I_Piso(Inventario.FK_Piso)
+        Dim Sala As New I_Sala(Inventario.FK_Sala)
 
-        If (Not Local1.IsNew) Then
-            vFuncao1 = Local1.Descricao
+        If (Not Edificio.IsNew) Then
+            vEdificio = Edificio.Descricao
         End If
 
-        If (Not Actividade1.IsNew) Then
-            vFuncao2 = Actividade1.Descricao
+        If (Not Piso.IsNew) Then
+            vPiso = Piso.Descricao
         End If
 
-        If (Not Actividade2.IsNew) Then
-            vFuncao3 = Actividade2.Descricao
+        If (Not Sala.IsNew) Then
+            vSala = Sala.Descricao
         End If
 
         Return New DTOReportF1(NomeEscola, Classificacao.Designacao, CodClass, CodTipoBem, CodBem, Actividade.Actividade,
@@ -123,11 +122,11 @@ Public Class ImpressoesService
                                InventarioAquisicao.NumeroRendas, InventarioAquisicao.ValorRenda, vDataIncioActividade, vDataFimActividade,
                                InventarioAquisicao.ValorResidual, vOpcaoCompra, Inventario.ClassificacaoEconomica,
                                Inventario.ClassificacaoPatrimonial, Inventario.ClassificacaoFuncional,
-                               Alteracao.Codigo, vDataAlteracao, vVidaUtil, vValorAlteracoes,
-                               InventarioAquisicao.Valor + vDataAlteracao, Abate.Designacao,
+                               Alteracao.Codigo, vValorAlteracao, vVidaUtil, vMesAnoAlteracao,
+                               InventarioAquisicao.Valor + vValorAlteracao, Abate.Designacao,
                                InventarioAbate.Receita, InventarioAbate.ClassificacaoReceita, vDataAbate,
                                Inventario.Observacao, vValorInciailEntrada, vValorInciailCompra, vValorInciailCabaz,
-                               vValorInciailOferta, vValorResidual, vFuncao1, vFuncao2, vFuncao3, Inventario.NumFactura)
+                               vValorInciailOferta, vAmortizacaoAnual, vEdificio, vPiso, vSala, Inventario.NumFactura)
     End Function
 
 #Region "F002"
@@ -592,9 +591,9 @@ Public Class ImpressoesService
                 '=============================
                 'Var rebuscar a ultima alteracao 
                 Dim vAlteracaoCodigo As I_CodAlteracao = Nothing
-                Dim vDataInvAlteracao = DaUltimaLinhaAlteracaoDoInventario(vPk_Inventario)
-                If (Not vDataInvAlteracao Is Nothing) Then
-                    vAlteracaoCodigo = New I_CodAlteracao(vDataInvAlteracao.Fk_CodAlteracao)
+                Dim vUltimaAlteracao = DaUltimaLinhaAlteracaoDoInventario(vPk_Inventario)
+                If (Not vUltimaAlteracao Is Nothing) Then
+                    vAlteracaoCodigo = New I_CodAlteracao(vUltimaAlteracao.Fk_CodAlteracao)
                 End If
 
                 Dim vSoma_Alteracao_Acrescimo As Double = 0
@@ -739,9 +738,9 @@ Public Class ImpressoesService
 
                 '===
                 Dim vAlteracaoCodigo As I_CodAlteracao = Nothing
-                Dim vDataInvAlteracao = DaUltimaLinhaAlteracaoDoInventario(vPk_Inventario)
-                If (Not vDataInvAlteracao Is Nothing) Then
-                    vAlteracaoCodigo = New I_CodAlteracao(vDataInvAlteracao.Fk_CodAlteracao)
+                Dim vUltimaAlteracao = DaUltimaLinhaAlteracaoDoInventario(vPk_Inventario)
+                If (Not vUltimaAlteracao Is Nothing) Then
+                    vAlteracaoCodigo = New I_CodAlteracao(vUltimaAlteracao.Fk_CodAlteracao)
                 End If
                 '=======
 
@@ -903,28 +902,28 @@ Public Class ImpressoesService
 
                 Dim PatrimonioFinalBruto As Double
                 Dim PatrimonioFinalLiquido As Double
-                Dim Diminuicao_total As Double
-                Dim DiminuicaoTaxaAmortizacao As Double
+                Dim TotalAcrescimos As Double
+                Dim TotalDiminuicoes As Double
 
 
-                Dim AcrescimoTotal As Double = vsoma_alteracao + vInventarioAquisicao.Valor
-                Dim PatrimonioInicialLiquido As Double = AcrescimoTotal - vlAmortizacaoPrevia
+                Dim PatrimonioInicialBruto As Double = vsoma_alteracao + vInventarioAquisicao.Valor
+                Dim PatrimonioInicialLiquido As Double = PatrimonioInicialBruto - vlAmortizacaoPrevia
 
                 'RECEITA
-                Diminuicao_total = vAcrescimoAquisicoes + vacrescimoReavaliacao
-                DiminuicaoTaxaAmortizacao = vlAmortizacaoAtual + vacrescimoReparacional + vabate.Receita
+                TotalAcrescimos = vAcrescimoAquisicoes + vacrescimoReavaliacao
+                TotalDiminuicoes = vlAmortizacaoAtual + vacrescimoReparacional + vabate.Receita
 
-                PatrimonioFinalBruto = AcrescimoTotal - vabate.Receita
+                PatrimonioFinalBruto = PatrimonioInicialBruto - vabate.Receita
                 PatrimonioFinalLiquido = PatrimonioFinalBruto - vlAmortizacaoPrevia
 
 
-                Dim vvalorizacao_Bruto = PatrimonioFinalBruto - AcrescimoTotal
+                Dim vvalorizacao_Bruto = PatrimonioFinalBruto - PatrimonioInicialBruto
                 Dim vvalorizacao_Liquido = PatrimonioFinalLiquido - PatrimonioInicialLiquido
 
-                Tab.Rows.Add(CodClass, CodTipoBem, CodBem, ClasseInventario.Designacao, AcrescimoTotal, PatrimonioInicialLiquido,
-                             vInventarioAquisicao.Valor, vAcrescimoAquisicoes, vacrescimoReavaliacao, Diminuicao_total,
+                Tab.Rows.Add(CodClass, CodTipoBem, CodBem, ClasseInventario.Designacao, PatrimonioInicialBruto, PatrimonioInicialLiquido,
+                             vInventarioAquisicao.Valor, vAcrescimoAquisicoes, vacrescimoReavaliacao, TotalAcrescimos,
                              vabate.Receita, vacrescimoReparacional, vlAmortizacaoAtual,
-                             vlAmortizacaoPrevia, DiminuicaoTaxaAmortizacao, PatrimonioFinalBruto, PatrimonioFinalLiquido,
+                             vlAmortizacaoPrevia, TotalDiminuicoes, PatrimonioFinalBruto, PatrimonioFinalLiquido,
                              vvalorizacao_Bruto, vvalorizacao_Liquido)
             End If
 
