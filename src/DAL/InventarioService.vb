@@ -1082,10 +1082,10 @@ Public Class InventarioService
 
         Dim Lst As I_InventarioCollection = New I_InventarioCollection
         Dim ant As Integer = 0
-        Dim Encarregado As Integer
+        Dim NumFinal As Integer
 
         For Each d As I_Inventario In c
-            Encarregado = 0
+            NumFinal = 0
 
             ' Walks the numbers in ascending order and closes gaps. Each number after the first
             ' must be the previous one plus one, otherwise it is rewritten. Example: 1, 2, 5, 6
@@ -1096,15 +1096,15 @@ Public Class InventarioService
                 d.NumInventario = ant + 1
                 Lst.Add(d)
 
-                Encarregado = d.NumInventario
+                NumFinal = d.NumInventario
 
             Else
-                Encarregado = d.NumInventario
+                NumFinal = d.NumInventario
             End If
 
             ' ant holds the number the record ends up with, not the number it had. One gap
             ' therefore shifts every later record down by the size of the gap.
-            ant = Encarregado
+            ant = NumFinal
         Next
 
         ' Only rewritten records are in Lst, so untouched records are not saved again.
@@ -1850,14 +1850,14 @@ Public Class InventarioService
         Dim D As Date = Date.Parse(NovaData)
         Dim sb As New StringBuilder
         For Each inv As DTOInventario In Lst
-            ' PodeApagar becomes True when the record must be left out. Both checks run, so a
+            ' NaoPodeAlterar becomes True when the record must be left out. Both checks run, so a
             ' record with alterations and a disposal produces two messages.
-            Dim PodeApagar As Boolean = False
+            Dim NaoPodeAlterar As Boolean = False
             ' Records that already have the new date are dropped without a message.
             If inv.Data <> D Then
                 If ExistemAlteracoes(inv.Pk_Inventario) Then
                     sb.AppendLine("O Inventário nº" & CStr(inv.NumInventario) & " não foi alterado porque tem Alterações patrimoniais")
-                    PodeApagar = True
+                    NaoPodeAlterar = True
                 End If
                 Dim iab As New I_InventarioAbate(I_InventarioAbate.Columns.Fk_Inventario, inv.Pk_Inventario)
                 If Not iab.IsNew Then
@@ -1865,10 +1865,10 @@ Public Class InventarioService
                     ' block the change.
                     If iab.Fk_CodAbate <> 0 Then
                         sb.AppendLine("O Inventário nº" & CStr(inv.NumInventario) & " não foi alterado porque já foi abatido.")
-                        PodeApagar = True
+                        NaoPodeAlterar = True
                     End If
                 End If
-                If Not PodeApagar Then ''Não tem alterações nem abates - pode mudar de ano
+                If Not NaoPodeAlterar Then ''Não tem alterações nem abates - pode mudar de ano
                     Lsq.Add(inv)
                 End If
             End If
