@@ -27,20 +27,20 @@ Namespace DAL
 			For i As Integer = Me.Count - 1 To 0 Step -1
 				Dim item As I_Ano = Me(i)
 				For Each w As SubSonic.Where In Me.wheres
-					Dim bMatch As Boolean = False
+					Dim shouldRemove As Boolean = False
 					Dim propInfo As Reflection.PropertyInfo = item.[GetType]().GetProperty(w.ColumnName)
 					If propInfo.CanRead Then
 						Dim val As Object = propInfo.GetValue(item, Nothing)
 						Select Case w.Comparison
 							Case SubSonic.Comparison.Equals
 								If Not Object.Equals(val, w.ParameterValue) Then
-									bMatch = True
+									shouldRemove = True
 								End If
 								Exit Select
 						
 						End Select
 					End If
-					If bMatch Then
+					If shouldRemove Then
 						Me.Remove(item)
 						Exit For
 					End If

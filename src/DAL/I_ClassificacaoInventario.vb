@@ -29,7 +29,7 @@ Namespace DAL
             For i As Integer = Me.Count - 1 To 0 Step -1
                 Dim item As I_ClassificacaoInventario = Me(i)
                 For Each w As Where In Me.wheres
-                    Dim isMatch As Boolean = False
+                    Dim shouldRemove As Boolean = False
                     Dim compareTo As Object = Nothing
                     Dim colValue As Object = Nothing
                     compareTo = w.ParameterValue
@@ -39,18 +39,17 @@ Namespace DAL
                     If prop.CanRead Then
                         colValue = prop.GetValue(item, Nothing)
                         ' Only Equals comparisons can remove an item. Any other comparison leaves
-                        ' isMatch False and the item is kept.
+                        ' shouldRemove False and the item is kept.
                         Select Case w.Comparison
                             Case Comparison.Equals
-                                ' Here isMatch means the item fails the condition. For example,
-                                ' with Classe = "A", an item whose Classe is "B" is removed.
+                                ' For example, with Classe = "A", an item whose Classe is "B" is removed.
                                 If Not Object.Equals(colValue, compareTo) Then
-                                    isMatch = True
+                                    shouldRemove = True
                                 End If
                         End Select
                     End If
                     ' Once an item is removed, its remaining conditions are not checked.
-                    If isMatch Then
+                    If shouldRemove Then
                         Me.Remove(item)
                         Exit For
                     End If

@@ -25,7 +25,7 @@ Namespace DAL
             For i As Integer = Me.Count - 1 To 0 Step -1
                 Dim item As I_CodAbate = Me(i)
                 For Each w As Where In Me.wheres
-                    Dim isMatch As Boolean = False
+                    Dim shouldRemove As Boolean = False
                     Dim compareTo As Object = Nothing
                     Dim colValue As Object = Nothing
                     compareTo = w.ParameterValue
@@ -37,11 +37,11 @@ Namespace DAL
                                 ' A value that differs from the condition marks the item for
                                 ' removal.
                                 If Not Object.Equals(colValue, compareTo) Then
-                                    isMatch = True
+                                    shouldRemove = True
                                 End If
                         End Select
                     End If
-                    If isMatch Then
+                    If shouldRemove Then
                         Me.Remove(item)
                         Exit For
                     End If

@@ -23,9 +23,9 @@ Public Class I_ConferenciasLogCollection
 			For Each search As SubSonic.Where In Me.wheres
 				Dim shouldRemove As Boolean = False
 
-				Dim compareTo As PropertyInfo = item.GetType().GetProperty(search.ColumnName)
-				If compareTo.CanRead Then
-					Dim val As Object = compareTo.GetValue(item, Nothing)
+				Dim prop As PropertyInfo = item.GetType().GetProperty(search.ColumnName)
+				If prop.CanRead Then
+					Dim val As Object = prop.GetValue(item, Nothing)
 					
 					' Only Equals criteria filter; other comparisons keep the item.
 					Select Case search.Comparison

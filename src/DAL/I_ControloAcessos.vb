@@ -24,9 +24,9 @@ Namespace DAL
 					Dim bRemove As Boolean = False
 					' The condition's ColumnName is used as a property name, so it has to match a
 					' public property here exactly, e.g. "EnderecoIP".
-					Dim val As System.Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
-					If val.CanRead Then
-						Dim value As Object = val.GetValue(item, Nothing)
+					Dim prop As System.Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
+					If prop.CanRead Then
+						Dim value As Object = prop.GetValue(item, Nothing)
 						Select Case w.Comparison
 							Case Comparison.Equals
 								If Not Object.Equals(value, w.ParameterValue) Then

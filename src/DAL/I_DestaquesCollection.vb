@@ -19,9 +19,9 @@ Namespace DAL
 				Dim item As I_Destaques = Me(i)
 				For Each w As Where In wheres
 					Dim bRemove As Boolean = False
-					Dim val As System.Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
-					If val.CanRead Then
-						Dim value As Object = val.GetValue(item, Nothing)
+					Dim prop As System.Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
+					If prop.CanRead Then
+						Dim value As Object = prop.GetValue(item, Nothing)
 						Select Case w.Comparison
 							Case Comparison.Equals
 								If Not Object.Equals(value, w.ParameterValue) Then

@@ -21,12 +21,12 @@ Public Class I_ErrosConferenciasLogCollection
                 Dim remove As Boolean = False
                 Dim piInfo As Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
                 If piInfo.CanRead Then
-                    Dim compare As Object = piInfo.GetValue(item, Nothing)
+                    Dim val As Object = piInfo.GetValue(item, Nothing)
                     ' Only Equals comparisons are applied, so any other comparison never removes
                     ' an item.
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            If Not Object.Equals(compare, w.ParameterValue) Then remove = True
+                            If Not Object.Equals(val, w.ParameterValue) Then remove = True
                     End Select
                 End If
                 If remove Then

@@ -26,7 +26,7 @@ Public Class I_InventarioAbateCollection
         For i As Integer = Me.Count - 1 To 0 Step -1
             Dim item As I_InventarioAbate = Me(i)
             For Each w As Where In Me.wheres
-                Dim foundMatch As Boolean = False
+                Dim shouldRemove As Boolean = False
                 ' Conditions are matched to properties by name, so a condition's column name must
                 ' also be a property name of this class, such as "Receita".
                 Dim pi As Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
@@ -38,12 +38,12 @@ Public Class I_InventarioAbateCollection
                             ' equal a Long 5, so the parameter must have the property's type to
                             ' match.
                             If Not Object.Equals(val, w.ParameterValue) Then
-                                foundMatch = True
+                                shouldRemove = True
                             End If
                     End Select
                 End If
                 ' Once an item is removed, its remaining conditions are skipped.
-                If foundMatch Then
+                If shouldRemove Then
                     Me.Remove(item)
                     Exit For
                 End If

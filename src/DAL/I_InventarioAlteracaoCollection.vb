@@ -24,7 +24,7 @@ Public Class I_InventarioAlteracaoCollection
         For i As Integer = Me.Count - 1 To 0 Step -1
             Dim item As I_InventarioAlteracao = Me(i)
             For Each w As Where In Me.wheres
-                Dim foundMatch As Boolean = False
+                Dim shouldRemove As Boolean = False
                 Dim pi As Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
                 If pi.CanRead Then
                     Dim val As Object = pi.GetValue(item, Nothing)
@@ -33,11 +33,11 @@ Public Class I_InventarioAlteracaoCollection
                             ' Boxed Equals also compares types, so the parameter must have the
                             ' property's type.
                             If Not Object.Equals(val, w.ParameterValue) Then
-                                foundMatch = True
+                                shouldRemove = True
                             End If
                     End Select
                 End If
-                If foundMatch Then
+                If shouldRemove Then
                     Me.Remove(item)
                     Exit For
                 End If

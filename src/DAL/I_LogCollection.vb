@@ -23,7 +23,7 @@ Namespace DAL
 				' An item is removed as soon as one criterion fails, so the criteria combine as
 				' AND.
 				For Each test As SubSonic.Where In wheres
-					Dim compare As Boolean = False
+					Dim shouldRemove As Boolean = False
 					
 					Dim pi As Reflection.PropertyInfo = item.GetType().GetProperty(test.ColumnName)
 					If pi.CanRead Then
@@ -33,11 +33,11 @@ Namespace DAL
 						Select Case test.Comparison
 							Case SubSonic.Comparison.Equals
 								If Not Object.Equals(val, test.ParameterValue) Then
-									compare = True
+									shouldRemove = True
 								End If
 						End Select
 					End If
-					If compare Then
+					If shouldRemove Then
 						Me.Remove(item)
 						Exit For
 					End If

@@ -15,9 +15,9 @@ Public Class I_PisoCollection
             ' item.
             For Each w As Where In wheres
                 Dim removeItem As Boolean = False
-                Dim test As System.Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
-                If test.CanRead Then
-                    Dim columnValue As Object = test.GetValue(item, Nothing)
+                Dim prop As System.Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
+                If prop.CanRead Then
+                    Dim columnValue As Object = prop.GetValue(item, Nothing)
                     Select Case w.Comparison
                         Case Comparison.Equals
                             If Not Object.Equals(columnValue, w.ParameterValue) Then

@@ -25,7 +25,7 @@ Namespace DAL
 				' criterion's column name, so column names and property names must stay identical.
 				For Each col As SubSonic.Where In wheres
 					Dim piInfo As System.Reflection.PropertyInfo = item.[GetType]().GetProperty(col.ColumnName)
-					Dim isMatch As Boolean = False
+					Dim shouldRemove As Boolean = False
 					If piInfo.CanRead Then
 						Dim val As Object = piInfo.GetValue(item, Nothing)
 
@@ -37,13 +37,13 @@ Namespace DAL
 								' value. For example, with a criterion NIF = "123", a supplier
 								' whose NIF is "456" is removed and one whose NIF is "123" stays.
 								If Not Object.Equals(val, col.ParameterValue) Then
-									isMatch = True
+									shouldRemove = True
 								End If
 								Exit Select
 						End Select
 					End If
 
-					If isMatch Then
+					If shouldRemove Then
 						Me.Remove(item)
 						' One failed criterion is enough to remove the item, so the remaining
 						' criteria are not checked for it.
@@ -492,20 +492,20 @@ Namespace DAL
 				Dim item As I_Imagem = Me(i)
 				For Each col As SubSonic.Where In wheres
 					Dim piInfo As System.Reflection.PropertyInfo = item.[GetType]().GetProperty(col.ColumnName)
-					Dim isMatch As Boolean = False
+					Dim shouldRemove As Boolean = False
 					If piInfo.CanRead Then
 						Dim val As Object = piInfo.GetValue(item, Nothing)
 
 						Select Case col.Comparison
 							Case SubSonic.Comparison.Equals
 								If Not Object.Equals(val, col.ParameterValue) Then
-									isMatch = True
+									shouldRemove = True
 								End If
 								Exit Select
 						End Select
 					End If
 
-					If isMatch Then
+					If shouldRemove Then
 						Me.Remove(item)
 						Exit For
 					End If
@@ -892,20 +892,20 @@ Namespace DAL
 				Dim item As I_Inventario = Me(i)
 				For Each col As SubSonic.Where In wheres
 					Dim piInfo As System.Reflection.PropertyInfo = item.[GetType]().GetProperty(col.ColumnName)
-					Dim isMatch As Boolean = False
+					Dim shouldRemove As Boolean = False
 					If piInfo.CanRead Then
 						Dim val As Object = piInfo.GetValue(item, Nothing)
 
 						Select Case col.Comparison
 							Case SubSonic.Comparison.Equals
 								If Not Object.Equals(val, col.ParameterValue) Then
-									isMatch = True
+									shouldRemove = True
 								End If
 								Exit Select
 						End Select
 					End If
 
-					If isMatch Then
+					If shouldRemove Then
 						Me.Remove(item)
 						Exit For
 					End If

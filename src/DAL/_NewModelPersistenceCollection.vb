@@ -14,9 +14,9 @@ Namespace DAL
                 Dim item As _NewModelPersistence = Me(i)
                 For Each w As Where In wheres
                     Dim bRemove As Boolean = False
-                    Dim val As System.Reflection.PropertyInfo = item.[GetType]().GetProperty(w.ColumnName)
-                    If val.CanRead Then
-                        Dim thisValue As Object = val.GetValue(item, Nothing)
+                    Dim prop As System.Reflection.PropertyInfo = item.[GetType]().GetProperty(w.ColumnName)
+                    If prop.CanRead Then
+                        Dim thisValue As Object = prop.GetValue(item, Nothing)
                         Select Case w.Comparison
                             Case SubSonic.Comparison.Equals
                                 ' Object.Equals also compares the boxed types, so an Integer value

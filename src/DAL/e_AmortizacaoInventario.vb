@@ -33,25 +33,25 @@ Namespace DAL
 			For i As Integer = Me.Count - 1 To 0 Step -1
 				Dim item As I_AmortizacaoInventario = Me(i)
 				For Each w As SubSonic.Where In Me.wheres
-					Dim bMatch As Boolean = False
+					Dim shouldRemove As Boolean = False
 					Dim propInfo As Reflection.PropertyInfo = item.[GetType]().GetProperty(w.ColumnName)
 					If propInfo.CanRead Then
 						Dim val As Object = propInfo.GetValue(item, Nothing)
-						' Only Equals conditions are checked. Any other comparison leaves bMatch
+						' Only Equals conditions are checked. Any other comparison leaves shouldRemove
 						' False, so it never removes an item.
 						Select Case w.Comparison
 							Case SubSonic.Comparison.Equals
-								' bMatch becomes True when the value differs. Boxed Equals also
+								' shouldRemove becomes True when the value differs. Boxed Equals also
 								' compares types, so an Integer property of 5 against a Long
 								' parameter of 5 counts as different and the item is dropped.
 								If Not Object.Equals(val, w.ParameterValue) Then
-									bMatch = True
+									shouldRemove = True
 								End If
 								Exit Select
 						
 						End Select
 					End If
-					If bMatch Then
+					If shouldRemove Then
 						' One failing condition is enough to drop the item. Exit For skips the
 						' remaining conditions for an item that is already gone.
 						Me.Remove(item)
