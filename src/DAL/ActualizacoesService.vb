@@ -13,10 +13,9 @@ Namespace DAL
 
     Public Class ActualizacoesService
         ''' <summary>
-        ''' This holds a connection string, not a provider name, taken from the SubSonic
-        ''' "Inventario" provider; ExecuteSQL and GetDataSet use it as such.
+        ''' The connection string of the SubSonic "Inventario" provider, for ExecuteSQL and GetDataSet.
         ''' </summary>
-        Private ProviderName As String = SubSonic.DataService.GetInstance("Inventario").DefaultConnectionString
+        Private InventarioConnectionString As String = SubSonic.DataService.GetInstance("Inventario").DefaultConnectionString
         Private fkEscola As Integer
 
         ''' <summary>
@@ -222,7 +221,7 @@ Namespace DAL
                 ' logged. It stops this step before I_AmortizacaoInventario and before the version
                 ' is recorded.
                 Dim sql = "CREATE TABLE [dbo].[I_Documento]([Pk_Documento] [int] IDENTITY(1,1) NOT NULL, [Fk_SubParteInventario] [int] NULL, [SubParteInventario] [nvarchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Documento] [image] NULL, [NomeDocumento] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_I_Documento] PRIMARY KEY CLUSTERED ([Pk_Documento] ASC) ON [PRIMARY]) ON [PRIMARY] TEXTIMAGE_ON [PRIMARY]"
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
 
             '' Adicionar a I_AmortizacaoInventario
@@ -236,7 +235,7 @@ Namespace DAL
             sql = "SELECT * FROM I_CodAbate"
             ' The code tables must already exist from Actualizacao_2010_01. Seeding happens only
             ' when a table is empty, so a table with even one row is left as it is.
-            Dim data As DataTable = UtilService.GetDataSet(ProviderName, sql).Tables(0)
+            Dim data As DataTable = UtilService.GetDataSet(InventarioConnectionString, sql).Tables(0)
             If data.Rows.Count = 0 Then
                 ' Explicit keys keep each code at a fixed id, 1 to 8 here, for the Fk_ columns
                 ' that point at it. IDENTITY_INSERT holds per session and for one table at a time.
@@ -252,12 +251,12 @@ Namespace DAL
                 sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (7, N'07', N'Sinistro e incêndio', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (8, N'08', N'Outros', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= " SET IDENTITY_INSERT [dbo].[I_CodAbate] OFF"
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
 
             '' Adicionar a I_CodAlteracao
             sql = "SELECT * FROM I_CodAlteracao"
-            Dim data1 As DataTable = UtilService.GetDataSet(ProviderName, sql).Tables(0)
+            Dim data1 As DataTable = UtilService.GetDataSet(InventarioConnectionString, sql).Tables(0)
             If data1.Rows.Count = 0 Then
                 sql = "SET IDENTITY_INSERT [dbo].[I_CodAlteracao] ON "
                 sql &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (1, N'AV', N'Acréscimo de vida útil', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
@@ -265,12 +264,12 @@ Namespace DAL
                 sql &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (3, N'DE', N'Desvalorização excepcional por razões de obsolescência, deterioração, etc', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (4, N'VE', N'Valorização excepcional, por razões de mercado', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= " SET IDENTITY_INSERT [dbo].[I_CodAlteracao] OFF"
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
 
             '' Adicionar a I_CodAquisicao
             sql = "SELECT * FROM I_CodAquisicao"
-            Dim data2 As DataTable = UtilService.GetDataSet(ProviderName, sql).Tables(0)
+            Dim data2 As DataTable = UtilService.GetDataSet(InventarioConnectionString, sql).Tables(0)
             If data2.Rows.Count = 0 Then
                 sql = "SET IDENTITY_INSERT [dbo].[I_CodAquisicao] ON "
                 sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (1, N'01', N'Aquisição compra', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
@@ -283,12 +282,12 @@ Namespace DAL
                 sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (8, N'08', N'Aquisição por reversão', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) VALUES (9, N'09', N'Outros', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= "SET IDENTITY_INSERT [dbo].[I_CodAquisicao] OFF"
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
 
             '' Adicionar a I_Actividade
             sql = "SELECT * FROM I_Actividade"
-            Dim data3 As DataTable = UtilService.GetDataSet(ProviderName, sql).Tables(0)
+            Dim data3 As DataTable = UtilService.GetDataSet(InventarioConnectionString, sql).Tables(0)
             If data3.Rows.Count = 0 Then
                 sql = "SET IDENTITY_INSERT [dbo].[I_Actividade] ON "
                 sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (1, 191, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
@@ -301,12 +300,12 @@ Namespace DAL
                 sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (8, 198, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) VALUES (9, 199, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= " SET IDENTITY_INSERT [dbo].[I_Actividade] OFF"
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
 
             '' Adicionar a I_TipoDespesaAquisicao
             sql = "SELECT * FROM I_TipoDespesaAquisicao"
-            Dim data4 As DataTable = UtilService.GetDataSet(ProviderName, sql).Tables(0)
+            Dim data4 As DataTable = UtilService.GetDataSet(InventarioConnectionString, sql).Tables(0)
             If data4.Rows.Count = 0 Then
                 sql = "SET IDENTITY_INSERT [dbo].[I_TipoDespesaAquisicao] ON "
                 sql &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) VALUES (1, N'Custo Aquisição', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
@@ -314,7 +313,7 @@ Namespace DAL
                 sql &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) VALUES (3, N'Justo Valor', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) VALUES (4, N'Despesas Incluidas', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
                 sql &= " SET IDENTITY_INSERT [dbo].[I_TipoDespesaAquisicao] OFF"
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
 
         End Sub
@@ -332,7 +331,7 @@ Namespace DAL
             sql &= "ALTER TABLE I_Configuracao ADD Telefone nvarchar(250) "
             sql &= "ALTER TABLE I_Configuracao ADD FAX nvarchar(250) "
             sql &= "ALTER TABLE I_Configuracao ADD EMail nvarchar(250)"
-            ExecuteSQL(ProviderName, sql)
+            ExecuteSQL(InventarioConnectionString, sql)
         End Sub
 
         Private Sub Actualizacao_2010_05()
@@ -342,7 +341,7 @@ Namespace DAL
             Dim sql As String
             Dim data As DataTable
             sql = "SELECT * FROM I_ClassificacaoInventario"
-            data = GetDataSet(ProviderName, sql).Tables(0)
+            data = GetDataSet(InventarioConnectionString, sql).Tables(0)
 
             sql = ""
             For Each row As DataRow In data.Rows
@@ -360,11 +359,11 @@ Namespace DAL
             ' Statements are batched into one command. With no rows the string stays empty and is
             ' not sent, since SqlCommand refuses an empty command text.
             If sql <> "" Then
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
 
             sql = "SELECT * FROM I_AmortizacaoInventario"
-            data = GetDataSet(ProviderName, sql).Tables(0)
+            data = GetDataSet(InventarioConnectionString, sql).Tables(0)
 
             sql = ""
             For Each row As DataRow In data.Rows
@@ -380,7 +379,7 @@ Namespace DAL
                 sql = sql & "UPDATE I_AmortizacaoInventario SET VidaUtil = " & vidaUtil & " WHERE Pk_AmortizacaoInventario = " & id & "; "
             Next
             If sql <> "" Then
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
 
         End Sub
@@ -433,7 +432,7 @@ Namespace DAL
                             "VALUES ('" & Classe_ & "', '" & Tipo_ & "', '" & Bem_ & "', '" & Designacao & "', " & TaxaAmortizacao.Replace(",", ".") & ", " & Classificacao_ & ", '" & ClasseInventario & "', '" & Now.Date.ToString("yyyyMMdd") & "', 'INOVAR-MIRETEC'); "
             Next
             ' All rows go to the server as one batch.
-            ExecuteSQL(ProviderName, sql)
+            ExecuteSQL(InventarioConnectionString, sql)
         End Sub
 
 
@@ -456,23 +455,23 @@ Namespace DAL
             ' again.
             If Not VerificaExisteCampoTabela("I_Inventario", "FK_Edificio") Then
                 sql = "ALTER TABLE I_Inventario ADD FK_Edificio INT NULL"
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
             If Not VerificaExisteCampoTabela("I_Inventario", "FK_Piso") Then
                 sql = "ALTER TABLE I_Inventario ADD FK_Piso INT NULL"
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
             If Not VerificaExisteCampoTabela("I_Inventario", "FK_Sala") Then
                 sql = "ALTER TABLE I_Inventario ADD FK_Sala INT NULL"
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
             If Not VerificaExisteCampoTabela("I_Inventario", "NumFactura") Then
                 sql = "ALTER TABLE I_Inventario ADD NumFactura VARCHAR(250) NULL"
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
             If Not VerificaExisteCampoTabela("I_Inventario", "FK_Imagem") Then
                 sql = "ALTER TABLE I_Inventario ADD FK_Imagem INT NULL"
-                ExecuteSQL(ProviderName, sql)
+                ExecuteSQL(InventarioConnectionString, sql)
             End If
 
         End Sub
@@ -484,7 +483,7 @@ Namespace DAL
             ' recorded a version, no row is added again, and False is returned.
             sql = "SELECT Versao FROM D_Versao WHERE Versao = '" & Replace(Versao, "'", "''") & "' AND FK_Escola = " & fkEscola
 
-            If GetDataSet(ProviderName, sql).Tables(0).Rows.Count > 0 Then
+            If GetDataSet(InventarioConnectionString, sql).Tables(0).Rows.Count > 0 Then
                 Return False
             End If
 
@@ -494,7 +493,7 @@ Namespace DAL
             sql = "INSERT INTO D_Versao (FK_Escola, Versao, CreatedOn, CreatedBy, ModifiedOn, ModifiedBy) " &
                   "VALUES (" & fkEscola & ", '" & Replace(Versao, "'", "''") & "', CONVERT(DATETIME,'" & DateTime.Now & "',105), '', " &
                   "CONVERT(DATETIME,'" & DateTime.Now & "',105), '' )"
-            ExecuteSQL(ProviderName, sql)
+            ExecuteSQL(InventarioConnectionString, sql)
 
             Return True
         End Function
@@ -510,7 +509,7 @@ Namespace DAL
             sql = "SELECT CASE WHEN (MAX(Versao) IS NULL) THEN 0 ELSE MAX(CAST(REPLACE(Versao, '.', '') AS INT)) END AS Versao "
             sql &= "FROM D_Versao "
             sql &= "WHERE (FK_Escola = " & IDEscola & ") "
-            data = GetDataSet(ProviderName, sql)
+            data = GetDataSet(InventarioConnectionString, sql)
             If data.Tables(0).Rows.Count = 0 Then
                 Return 0
             Else
@@ -537,15 +536,15 @@ Namespace DAL
 
                     Case "I_AmortizacaoInventario"
                         sql = "CREATE TABLE [dbo].[I_AmortizacaoInventario]([Pk_AmortizacaoInventario] [int] IDENTITY(1,1) NOT NULL, [Fk_Iventario] [int] NULL, [Data] [datetime] NULL, [Tipo] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Fk_CodAquisicao] [int] NULL, [ValorBruto] [float] NULL, [VidaUtil] [int] NULL, [Taxa] [float] NULL, [ValorAmortizacao] [float] NULL, [ValorLiquido] [float] NULL, CONSTRAINT [PK_AmortizacaoInventario] PRIMARY KEY CLUSTERED ([Pk_AmortizacaoInventario] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "D_Versao"
                         sql = "CREATE TABLE [dbo].[D_Versao]([PK_Versao] [int] IDENTITY(1,1) NOT NULL, [FK_Escola] [int] NULL, [Versao] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CreatedOn] [datetime] NULL, [CreatedBy] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedOn] [datetime] NULL, [ModifiedBy] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_D_Versao] PRIMARY KEY CLUSTERED ([PK_Versao] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_Ano"
                         sql = "CREATE TABLE [dbo].[I_Ano]([Pk_Ano] [int] IDENTITY(1,1) NOT NULL, [Ano] [int] NULL, [Fk_AnoLog] [nchar](10) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Bloqueado] [bit] NULL, [CreatedOn] [datetime] NULL, [CreatedBy] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedOn] [datetime] NULL, [ModifiedBy] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_I_Ano] PRIMARY KEY CLUSTERED ([Pk_Ano] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
                         sql = ""
                         ' Seeds one row per year from 2000 to the current year, so a current year
                         ' Y gives Y - 1999 rows. Later years are not added here, since this runs
@@ -553,15 +552,15 @@ Namespace DAL
                         For ano = 2000 To Now.Year
                             sql &= "INSERT INTO [dbo].[I_ANO] ([Ano]) VALUES (" & ano & ") "
                         Next
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_AnoLog"
                         sql = "CREATE TABLE [dbo].[I_AnoLog]([Pk_AnoLog] [int] IDENTITY(1,1) NOT NULL, [Encerrado] [bit] NULL, [Data] [datetime] NULL, [Fk_Ano] [int] NULL, [CreatedOn] [datetime] NULL, [CreatedBy] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedOn] [datetime] NULL, [ModifiedBy] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_AnoLog] PRIMARY KEY CLUSTERED ([Pk_AnoLog] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_Configuracao"
                         sql = "CREATE TABLE [dbo].[I_Configuracao]([Pk_Configuaracao] [int] IDENTITY(1,1) NOT NULL, [NomeEscola] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CodEscola] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Director] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CoordenadorTecnico] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Indice100] [float] NULL, [Fk_Ano] [int] NULL, [CreatedOn] [datetime] NULL, [CreatedBy] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedOn] [datetime] NULL, [ModifiedBy] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Morada] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Telefone] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [FAX] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [EMail] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_I_Configuracao] PRIMARY KEY CLUSTERED ([Pk_Configuaracao] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                         ' The single configuration row has id 1 and empty fields. The table is
                         ' created with Morada, Telefone, FAX and EMail already, so
@@ -569,78 +568,78 @@ Namespace DAL
                         sql = "SET IDENTITY_INSERT [dbo].[I_Configuracao] ON "
                         sql &= "INSERT INTO [dbo].[I_Configuracao] ([Pk_Configuaracao], [NomeEscola], [CodEscola], [Director], [CoordenadorTecnico], [Indice100], [Fk_Ano], [CreatedOn], [CreatedBy], [ModifiedOn], [ModifiedBy]) VALUES (1, N'', N'', N'', N'', 0, 0, NULL, NULL, NULL, NULL) "
                         sql &= "SET IDENTITY_INSERT [dbo].[I_Configuracao] OFF"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_ClassificacaoInventario"
                         sql = "CREATE TABLE [dbo].[I_ClassificacaoInventario]([Pk_ClassificacaoInventario] [int] IDENTITY(1,1) NOT NULL, [Classe] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Tipo] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Bem] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Designacao] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [TaxaAmortizacao] [float] NULL, [VidaUtil] [float] NULL, [Classificacao] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_I_ClassificacaoInventario] PRIMARY KEY CLUSTERED ([Pk_ClassificacaoInventario] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
                         ' Filling happens only when the table is created, so an existing table is
                         ' never refilled from the list.
                         PreencheTabelaI_ClassificacaoInventario()
 
                     Case "I_CodAbate"
                         sql = "CREATE TABLE [dbo].[I_CodAbate]([Pk_CodAbate] [int] IDENTITY(1,1) NOT NULL, [Codigo] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Designacao] [varchar](200) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_CodAbate] PRIMARY KEY CLUSTERED ([Pk_CodAbate] ASC ) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_CodAlteracao"
                         sql = "CREATE TABLE [dbo].[I_CodAlteracao]([Pk_CodAlteracao] [int] IDENTITY(1,1) NOT NULL, [Codigo] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Designacao] [varchar](200) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_CodAlteracoes] PRIMARY KEY CLUSTERED ([Pk_CodAlteracao] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_CodAquisicao"
                         sql = "CREATE TABLE [dbo].[I_CodAquisicao]([Pk_CodAquisicao] [int] IDENTITY(1,1) NOT NULL, [Codigo] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Designacao] [varchar](200) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_CodAquisicao] PRIMARY KEY CLUSTERED ([Pk_CodAquisicao] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_Actividade"
                         sql = "CREATE TABLE [dbo].[I_Actividade]([Pk_Actividades] [int] IDENTITY(1,1) NOT NULL, [Actividade] [int] NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_I_Actividade] PRIMARY KEY CLUSTERED ([Pk_Actividades] ASC ) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_Fornecedor"
                         sql = "CREATE TABLE [dbo].[I_Fornecedor]([Pk_Fornecedor] [int] IDENTITY(1,1) NOT NULL, [Nome] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [NIF] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_Fornecedor] PRIMARY KEY CLUSTERED ([Pk_Fornecedor] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_Inventario"
                         sql = "CREATE TABLE [dbo].[I_Inventario]([Pk_Inventario] [int] IDENTITY(1,1) NOT NULL, [NumInventario] [int] NULL, [Fk_Fornecedor] [int] NULL, [Designacao] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Fk_ClassificacaoInventario] [int] NULL, [Fk_Local] [int] NULL, [Data] [datetime] NULL, [NumRequisicaoOficial] [varchar](50) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Fk_Actividade] [int] NULL, [ClassificacaoEconomica] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ClassificacaoPatrimonial] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ClassificacaoFuncional] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [RefMarca] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Modelo] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Cor] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Comprimento] [float] NULL, [Largura] [float] NULL, [Altura] [float] NULL, [Observacao] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_I_Inventario] PRIMARY KEY CLUSTERED ([Pk_Inventario] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_Local"
                         sql = "CREATE TABLE [dbo].[I_Local]([Pk_Local] [int] IDENTITY(1,1) NOT NULL, [Designacao] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [Fk_Responsavel] [int] NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_I_Local] PRIMARY KEY CLUSTERED ([Pk_Local] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_Responsavel"
                         sql = "CREATE TABLE [dbo].[I_Responsavel]([Pk_Responsavel] [int] IDENTITY(1,1) NOT NULL, [Nome] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [NIF] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_Responsavel] PRIMARY KEY CLUSTERED ([Pk_Responsavel] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_InventarioAbate"
                         sql = "CREATE TABLE [dbo].[I_InventarioAbate]([Pk_InventarioAbate] [int] IDENTITY(1,1) NOT NULL, [Fk_Inventario] [int] NULL, [Fk_CodAbate] [int] NULL, [Data] [datetime] NULL, [Receita] [float] NULL, [ClassificacaoReceita] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_I_InventarioAbate] PRIMARY KEY CLUSTERED ([Pk_InventarioAbate] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_InventarioAlteracao"
                         sql = "CREATE TABLE [dbo].[I_InventarioAlteracao]([Pk_InventarioAlteracao] [int] IDENTITY(1,1) NOT NULL, [Fk_Inventario] [int] NULL, [Fk_CodAlteracao] [int] NULL, [Data] [datetime] NULL, [ValorAlteracao] [float] NULL, [VidaUtil] [int] NULL, [TaxaAmortisacao] [float] NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_I_InventarioAlteracao] PRIMARY KEY CLUSTERED ([Pk_InventarioAlteracao] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_InventarioAquisicao"
                         sql = "CREATE TABLE [dbo].[I_InventarioAquisicao]([Pk_InventarioAquisicao] [int] IDENTITY(1,1) NOT NULL, [Fk_Inventario] [int] NULL, [Fk_CodAquisicao] [int] NULL, [Fk_TipoDespesaAquisicao] [int] NULL, [Valor] [float] NULL, [ValorContrato] [float] NULL, [NumeroRendas] [int] NULL, [DataInicio] [datetime] NULL, [DataTermo] [datetime] NULL, [ValorRenda] [float] NULL, [ValorResidual] [float] NULL, [OpcaoCompra] [bit] NULL, CONSTRAINT [PK_I_InventarioAquisicao] PRIMARY KEY CLUSTERED ([Pk_InventarioAquisicao] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_TipoDespesaAquisicao"
                         sql = "CREATE TABLE [dbo].[I_TipoDespesaAquisicao]([Pk_TipoDespesaAquisicao] [int] IDENTITY(1,1) NOT NULL, [Descricao] [varchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [CreatedOn] [datetime] NULL, [ModifiedOn] [datetime] NULL, [CreatedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, [ModifiedBy] [nvarchar](250) COLLATE SQL_Latin1_General_CP1_CI_AS NULL, CONSTRAINT [PK_TipoDespesaAquisicao] PRIMARY KEY CLUSTERED ([Pk_TipoDespesaAquisicao] ASC) ON [PRIMARY]) ON [PRIMARY]"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_Edificio"
                         sql = "CREATE TABLE [dbo].[" & NomeTabela & "] (PK_Edificio INT IDENTITY PRIMARY KEY, Descricao VARCHAR(255) NULL, CreatedOn DATETIME NULL, CreatedBy VARCHAR(50) NULL, ModifiedOn DATETIME NULL, ModifiedBy VARCHAR(50) NULL)"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_Piso"
                         sql = "CREATE TABLE [dbo].[" & NomeTabela & "] (PK_Piso INT IDENTITY PRIMARY KEY, Descricao VARCHAR(255) NULL, CreatedOn DATETIME NULL, CreatedBy VARCHAR(50) NULL, ModifiedOn DATETIME NULL, ModifiedBy VARCHAR(50) NULL)"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_Sala"
                         sql = "CREATE TABLE [dbo].[" & NomeTabela & "] (PK_Sala INT IDENTITY PRIMARY KEY, Descricao VARCHAR(255) NULL, CreatedOn DATETIME NULL, CreatedBy VARCHAR(50) NULL, ModifiedOn DATETIME NULL, ModifiedBy VARCHAR(50) NULL)"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                     Case "I_Imagem"
                         sql = "CREATE TABLE [dbo].[" & NomeTabela & "] (PK_Imagem INT IDENTITY PRIMARY KEY, Imagem Image NULL, CreatedOn DATETIME NULL, CreatedBy VARCHAR(50) NULL, ModifiedOn DATETIME NULL, ModifiedBy VARCHAR(50) NULL)"
-                        ExecuteSQL(ProviderName, sql)
+                        ExecuteSQL(InventarioConnectionString, sql)
 
                 End Select
             Catch ex As Exception
@@ -655,7 +654,7 @@ Namespace DAL
             ' Matches the name in any schema and excludes views; quotes in the name are doubled.
             sql &= "WHERE TABLE_TYPE = 'BASE TABLE' AND TABLE_NAME = '" & Replace(nomeTabela, "'", "''") & "' "
             sql &= "ORDER BY TABLE_TYPE "
-            Dim data As DataSet = GetDataSet(ProviderName, sql)
+            Dim data As DataSet = GetDataSet(InventarioConnectionString, sql)
             If data.Tables(0).Rows.Count > 0 Then
                 Return True
             Else
@@ -668,7 +667,7 @@ Namespace DAL
             sql &= "FROM INFORMATION_SCHEMA.COLUMNS "
             sql &= "WHERE (TABLE_NAME = '" & Replace(nomeTabela, "'", "''") & "') AND (COLUMN_NAME = '" & Replace(Campo, "'", "''") & "') "
             Try
-                Return (GetDataSet(ProviderName, sql).Tables(0).Rows.Count > 0)
+                Return (GetDataSet(InventarioConnectionString, sql).Tables(0).Rows.Count > 0)
             Catch ex As Exception
                 ' Any failure of the lookup reports the column as present, so callers skip adding
                 ' it.
