@@ -104,9 +104,9 @@ Public Class ModelPersistence
         Return InovarMais.Core.Extensions.Data.DataTables.FirstCell(Of Integer)(InovarMais.Core.SQL.Q(BdItem.EduSigaV6, ServiceStack.Text.StringExtensions.FormatWith(existsQuery, {DataStoreName, PkField, InovarMais.Core.Extensions.StringExt.EscapeToSql(key)})), 0) > 0
     End Function
 
-    Private Const tooOldQuery As String = "select 1 from {0} where {1} = '{2}' and ModifiedOn > '{3}'"
+    Private Const fresherThanQuery As String = "select 1 from {0} where {1} = '{2}' and ModifiedOn > '{3}'"
     Private Shared Function IsFresherThan(ByVal key As String, ByVal validity As DateTime) As Boolean
-        Return InovarMais.Core.Extensions.Data.DataTables.FirstCell(Of Integer)(InovarMais.Core.SQL.Q(BdItem.EduSigaV6, ServiceStack.Text.StringExtensions.FormatWith(tooOldQuery, {DataStoreName, PkField, InovarMais.Core.Extensions.StringExt.EscapeToSql(key), validity.ToString("yyyy-MM-ddTHH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture)})), 0) > 0
+        Return InovarMais.Core.Extensions.Data.DataTables.FirstCell(Of Integer)(InovarMais.Core.SQL.Q(BdItem.EduSigaV6, ServiceStack.Text.StringExtensions.FormatWith(fresherThanQuery, {DataStoreName, PkField, InovarMais.Core.Extensions.StringExt.EscapeToSql(key), validity.ToString("yyyy-MM-ddTHH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture)})), 0) > 0
     End Function
 
     Private Const loadQuery As String = "select Model from {0} where {1} = '{2}'"
