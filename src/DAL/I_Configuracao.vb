@@ -442,7 +442,7 @@ Public Class I_Configuracao
             ' property; use Indice100HasValue for that. The XML attribute likewise carries 0 when
             ' the column is NULL.
             Dim tmpValue As Nullable(Of Double) = GetColumnValue(Of Nullable(Of Double))(Columns.Indice100)
-            Return If(tmpValue.HasValue, tmpValue.Value, CType(0, Double))
+            Return If(tmpValue.HasValue, tmpValue.Value, 0.0)
         End Get
         Set(ByVal value As Double)
             SetColumnValue(Columns.Indice100, value)
@@ -479,7 +479,7 @@ Public Class I_Configuracao
         Get
             ' A NULL Fk_Ano reads as 0. Check Fk_AnoHasValue to tell a stored 0 from NULL.
             Dim tmpValue As Nullable(Of Integer) = GetColumnValue(Of Nullable(Of Integer))(Columns.Fk_Ano)
-            Return If(tmpValue.HasValue, tmpValue.Value, CType(0, Integer))
+            Return If(tmpValue.HasValue, tmpValue.Value, 0)
         End Get
         Set(ByVal value As Integer)
             SetColumnValue(Columns.Fk_Ano, value)
@@ -502,7 +502,7 @@ Public Class I_Configuracao
             If Not value Then
                 SetColumnValue(Columns.Fk_Ano, Nothing)
             ElseIf value And Not col.HasValue Then
-                SetColumnValue(Columns.Fk_Ano, CType(0, Integer))
+                SetColumnValue(Columns.Fk_Ano, 0)
             End If
         End Set
     End Property
@@ -513,7 +513,7 @@ Public Class I_Configuracao
             ' A NULL CreatedOn reads as 1 January 1900 rather than failing. Check
             ' CreatedOnHasValue before treating that date as real.
             Dim tmpValue As Nullable(Of DateTime) = GetColumnValue(Of Nullable(Of DateTime))(Columns.CreatedOn)
-            Return If(tmpValue.HasValue, tmpValue.Value, CType(New DateTime(1900, 1, 1), DateTime))
+            Return If(tmpValue.HasValue, tmpValue.Value, New DateTime(1900, 1, 1))
         End Get
         Set(ByVal value As DateTime)
             SetColumnValue(Columns.CreatedOn, value)
@@ -536,7 +536,7 @@ Public Class I_Configuracao
             If Not value Then
                 SetColumnValue(Columns.CreatedOn, Nothing)
             ElseIf value And Not col.HasValue Then
-                SetColumnValue(Columns.CreatedOn, CType(New DateTime(1900, 1, 1), DateTime))
+                SetColumnValue(Columns.CreatedOn, New DateTime(1900, 1, 1))
             End If
         End Set
     End Property
@@ -557,7 +557,7 @@ Public Class I_Configuracao
             ' A NULL ModifiedOn reads as 1 January 1900. Check ModifiedOnHasValue before treating
             ' that date as real.
             Dim tmpValue As Nullable(Of DateTime) = GetColumnValue(Of Nullable(Of DateTime))(Columns.ModifiedOn)
-            Return If(tmpValue.HasValue, tmpValue.Value, CType(New DateTime(1900, 1, 1), DateTime))
+            Return If(tmpValue.HasValue, tmpValue.Value, New DateTime(1900, 1, 1))
         End Get
         Set(ByVal value As DateTime)
             SetColumnValue(Columns.ModifiedOn, value)
@@ -580,7 +580,7 @@ Public Class I_Configuracao
             If Not value Then
                 SetColumnValue(Columns.ModifiedOn, Nothing)
             ElseIf value And Not col.HasValue Then
-                SetColumnValue(Columns.ModifiedOn, CType(New DateTime(1900, 1, 1), DateTime))
+                SetColumnValue(Columns.ModifiedOn, New DateTime(1900, 1, 1))
             End If
         End Set
     End Property
@@ -700,7 +700,7 @@ Public Class I_Configuracao
         Get
             ' A NULL AnoLetivo reads as 0. Check AnoLetivoHasValue to tell a stored 0 from NULL.
             Dim tmpValue As Nullable(Of Integer) = GetColumnValue(Of Nullable(Of Integer))(Columns.AnoLetivo)
-            Return If(tmpValue.HasValue, tmpValue.Value, CType(0, Integer))
+            Return If(tmpValue.HasValue, tmpValue.Value, 0)
         End Get
         Set(ByVal value As Integer)
             SetColumnValue(Columns.AnoLetivo, value)
@@ -723,7 +723,7 @@ Public Class I_Configuracao
             If Not value Then
                 SetColumnValue(Columns.AnoLetivo, Nothing)
             ElseIf value And Not col.HasValue Then
-                SetColumnValue(Columns.AnoLetivo, CType(0, Integer))
+                SetColumnValue(Columns.AnoLetivo, 0)
             End If
         End Set
     End Property

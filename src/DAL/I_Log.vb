@@ -276,7 +276,7 @@ Public Class I_Log
 		Get
 			' A null IdTabela reads as 0, so 0 and null look alike here; use IdTabelaHasValue to
 			' tell them apart. The setter always stores a number and cannot write null.
-			Return If(GetColumnValue(Of [Nullable](Of Integer))(Columns.IdTabela), CType(0, Integer))
+			Return If(GetColumnValue(Of [Nullable](Of Integer))(Columns.IdTabela), 0)
 		End Get
 		Set(ByVal value As Integer)
 			SetColumnValue(Columns.IdTabela, value)
@@ -324,7 +324,7 @@ Public Class I_Log
 			If Not value Then
 				SetColumnValue(Columns.CreatedOn, Nothing)
 			ElseIf value And (myValue Is Nothing) Then
-				SetColumnValue(Columns.CreatedOn, CType(New DateTime(1900, 1, 1), DateTime))
+				SetColumnValue(Columns.CreatedOn, New DateTime(1900, 1, 1))
 			End If
 		End Set
 	End Property
@@ -362,7 +362,7 @@ Public Class I_Log
 			If Not value Then
 				SetColumnValue(Columns.ModifiedOn, Nothing)
 			ElseIf value And (myValue Is Nothing) Then
-				SetColumnValue(Columns.ModifiedOn, CType(New DateTime(1900, 1, 1), DateTime))
+				SetColumnValue(Columns.ModifiedOn, New DateTime(1900, 1, 1))
 			End If
 		End Set
 	End Property
@@ -400,7 +400,7 @@ Public Class I_Log
 			If Not value Then
 				SetColumnValue(Columns.DeletedOn, Nothing)
 			ElseIf value And (myValue Is Nothing) Then
-				SetColumnValue(Columns.DeletedOn, CType(New DateTime(1900, 1, 1), DateTime))
+				SetColumnValue(Columns.DeletedOn, New DateTime(1900, 1, 1))
 			End If
 		End Set
 	End Property

@@ -248,7 +248,7 @@ Public Class I_Actividade
         SetColumnValue(Columns.Actividade, Nothing)
       Else
         If value And Not hasValue.HasValue Then
-          SetColumnValue(Columns.Actividade, CType(0, Integer))
+          SetColumnValue(Columns.Actividade, 0)
         End If
       End If
     End Set
