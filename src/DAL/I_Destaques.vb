@@ -297,9 +297,7 @@ namespace DAL
                 Dim varData As DateTime? = GetColumnValue(Of DateTime?)(Columns.Data)
 
                 If Not varData.HasValue Then
-                    Dim varData2 As DateTime
-                    varData2 = New DateTime(1900, 1, 1)
-                    Return varData2
+                    Return New DateTime(1900, 1, 1)
                 Else
                     Return varData.Value
                 End If
@@ -357,9 +355,7 @@ namespace DAL
                 Dim varMostrar As Boolean? = GetColumnValue(Of Boolean?)(Columns.Mostrar)
 
                 If Not varMostrar.HasValue Then
-                    Dim varMostrar2 As Boolean
-                    varMostrar2 = false 
-                    Return varMostrar2
+                    Return False
                 Else
                     Return varMostrar.Value
                 End If
@@ -397,9 +393,7 @@ namespace DAL
                 ' A null column reads as 1900-01-01. Use CreatedOnHasValue to tell a null from
                 ' that date.
                 If Not varCreatedOn.HasValue Then
-                    Dim varCreatedOn2 As DateTime
-                    varCreatedOn2 = New DateTime(1900, 1, 1)
-                    Return varCreatedOn2
+                    Return New DateTime(1900, 1, 1)
                 Else
                     Return varCreatedOn.Value
                 End If
@@ -446,9 +440,7 @@ namespace DAL
                 ' A null column reads as 1900-01-01. Use ModifiedOnHasValue to tell a null from
                 ' that date.
                 If Not varModifiedOn.HasValue Then
-                    Dim varModifiedOn2 As DateTime
-                    varModifiedOn2 = New DateTime(1900, 1, 1)
-                    Return varModifiedOn2
+                    Return New DateTime(1900, 1, 1)
                 Else
                     Return varModifiedOn.Value
                 End If
@@ -495,9 +487,7 @@ namespace DAL
                 ' A null column reads as 1900-01-01. Use DeletedOnHasValue to tell a null from
                 ' that date.
                 If Not varDeletedOn.HasValue Then
-                    Dim varDeletedOn2 As DateTime
-                    varDeletedOn2 = New DateTime(1900, 1, 1)
-                    Return varDeletedOn2
+                    Return New DateTime(1900, 1, 1)
                 Else
                     Return varDeletedOn.Value
                 End If

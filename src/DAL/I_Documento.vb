@@ -220,9 +220,7 @@ Public Class I_Documento
     <XmlIgnore()> _
     Public Property Fk_SubParteInventarioHasValue() As Boolean
         Get
-            Dim ret As Boolean
-            ret = GetColumnValue(Of Nullable(Of Integer))(Columns.Fk_SubParteInventario).HasValue
-            Return ret
+            Return GetColumnValue(Of Nullable(Of Integer))(Columns.Fk_SubParteInventario).HasValue
         End Get
         Set(value As Boolean)
             ' False clears the column to NULL. True writes 0 only when the column is NULL, and
@@ -281,9 +279,7 @@ Public Class I_Documento
     <XmlIgnore()> _
     Public Property CreatedOnHasValue() As Boolean
         Get
-            Dim ret As Boolean
-            ret = GetColumnValue(Of Nullable(Of DateTime))(Columns.CreatedOn).HasValue
-            Return ret
+            Return GetColumnValue(Of Nullable(Of DateTime))(Columns.CreatedOn).HasValue
         End Get
         Set(value As Boolean)
             ' False clears CreatedOn to NULL. True fills in 1 January 1900 only when it is NULL.
@@ -311,9 +307,7 @@ Public Class I_Documento
     <XmlIgnore()> _
     Public Property ModifiedOnHasValue() As Boolean
         Get
-            Dim ret As Boolean
-            ret = GetColumnValue(Of Nullable(Of DateTime))(Columns.ModifiedOn).HasValue
-            Return ret
+            Return GetColumnValue(Of Nullable(Of DateTime))(Columns.ModifiedOn).HasValue
         End Get
         Set(value As Boolean)
             ' False clears ModifiedOn to NULL. True fills in 1 January 1900 only when it is NULL.
