@@ -1747,9 +1747,7 @@ Public Class InventarioService
     ' ##########################################################################
 #Region "ALTERAR ENTRADAS EM INVENTARIOS IGUAIS"
     Public Function DevTotalInventariosIguais(ByVal Inv As DTOInventario) As Integer
-        Dim ds As Integer = 0
-        ds = DevListaInventariosIguais(Inv).Count
-        Return ds
+        Return DevListaInventariosIguais(Inv).Count
     End Function
 
     ''' <summary>
