@@ -526,9 +526,12 @@ Public Class InventarioService
         Dim conf As I_Configuracao
         Dim novoAno As New I_Ano()
         ' The new year is the old year plus one and is saved before its key is written into
-        ' configuration row 1 as the active year. The old year's row is not changed here.
+        ' configuration row 1 as the active year. The old year is locked in the closing user's name.
         novoAno.Ano = aSubstituir.Ano + 1
         novoAno.Save()
+
+        aSubstituir.Bloqueado = True
+        aSubstituir.Save(id_UtilizadorQEncerrou)
 
         conf = New I_Configuracao(1)
         conf.Fk_Ano = novoAno.Pk_Ano

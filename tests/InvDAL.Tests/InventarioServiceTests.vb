@@ -245,7 +245,7 @@ Public Class InventarioServiceTests
     End Sub
 
     <Fact>
-    Public Sub GravaAnoEFechaOAntigo_AddsNextYearAndMakesItActiveLeavingTheOldOne()
+    Public Sub GravaAnoEFechaOAntigo_AddsNextYearMakesItActiveAndLocksTheOldOneInTheClosingUsersName()
         Svc.GravaConfiguracoes(0, "Escola", "1", "", "", 0, 0, "", "", "", "", "tester", {}, "", 2023, "")
         Svc.GravaAno(0, 2023, False, "tester")
         Dim antigo = Svc.CarregaAnosExistentes().Single()
@@ -255,7 +255,9 @@ Public Class InventarioServiceTests
         Dim ativo = Svc.CarregaAnoSelecionado()
         Assert.Equal(2024, ativo.Ano)
         Assert.NotEqual(antigo.Pk_Ano, ativo.Pk_Ano)
-        Assert.False(Svc.CarregaAno(antigo.Pk_Ano).Bloqueado)
+        Dim fechado = Svc.CarregaAno(antigo.Pk_Ano)
+        Assert.True(fechado.Bloqueado)
+        Assert.Equal("1", fechado.ModifiedBy)
     End Sub
 
     ' ---------------------------------------------------------------- rules: suppliers, locations, responsible people
